@@ -27,6 +27,8 @@ Public Class FT232R
     Public CLK12Last As String
     Public TplBuffer As String
     Public LastDescription
+    ''' <summary>The adapter description that a project expects.</summary>
+    Public OpendDescription As String
 
     Public TplEntry As Tpl
     ''' <summary>
@@ -441,9 +443,9 @@ Public Class FT232R
                 MsgBox("Ohne Name kann das Template nicht gespeichert werden !")
                 Exit Sub
             Else
-                CB_Template.SelectedText = TestName
+                CB_Template.SelectedIndex = CB_Template.FindStringExact(TestName)
 
-                ' SelectedIndex -1 is taken to mean that no template with this name exists yet.
+                ' SelectedIndex -1 means that no template with this name exists yet.
                 If CB_Template.SelectedIndex = -1 Then
                     CB_Template.Items.Add(TestName)
                     CB_Template.Text = TestName
