@@ -3,13 +3,19 @@ Imports WindowsApplication1.ATMEL_ISP
 
 ''' <summary>The programmer, through its default forms as the program creates them.</summary>
 Public Class IspTests
+    Implements IDisposable
     Private ReadOnly Forms As WindowsApplication1.My.MyProject.MyForms = WindowsApplication1.My.MyProject.Forms
 
     Public Sub New()
         Ui.Init()
     End Sub
 
-    ''' <summary>A new start: fresh forms, no adapter open, no templates.</summary>
+    ''' <summary>The adapter is free for the next test.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        FT_Device.Close()
+    End Sub
+
+    ''' <summary>A new start: fresh forms, no adapter open.</summary>
     Private Sub NewStart()
         If Forms.AVR_FTDI.Visible Then Forms.AVR_FTDI.Close()
         Forms.AVR_FTDI = Nothing

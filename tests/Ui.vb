@@ -8,6 +8,9 @@ Imports System.Threading
 ''' message boxes) that open while an action runs are answered in turn from a WinForms timer.
 ''' </summary>
 Friend Module Ui
+    ''' <summary>The texts of the message boxes seen by the last Run.</summary>
+    Public ReadOnly Seen As New List(Of String)
+
     ''' <summary>The stand-in keeps its chip in a state file of the test run's own.</summary>
     Sub Init()
         If Environment.GetEnvironmentVariable("FTD2XX_STUB_STATE") Is Nothing Then
@@ -26,7 +29,7 @@ Friend Module Ui
     Function Run(ByVal action As Action, ByVal ParamArray answers() As Action(Of Form)) As List(Of String)
         Dim pending As New Queue(Of Action(Of Form))(answers)
         Dim handled As New List(Of Form)
-        Dim texts As New List(Of String)
+        Seen.Clear()
         Dim timer As New Windows.Forms.Timer With {.Interval = 50}
         AddHandler timer.Tick,
             Sub()
@@ -35,7 +38,7 @@ Friend Module Ui
                     If f.Modal AndAlso f.Visible AndAlso Not handled.Contains(f) Then
                         handled.Add(f)
                         Dim text As String = MessageText(f)
-                        If text IsNot Nothing Then texts.Add(text)
+                        If text IsNot Nothing Then SyncLock Seen : Seen.Add(text) : End SyncLock
                         Dim answer As Action(Of Form) = If(pending.Count > 0, pending.Dequeue(), New Action(Of Form)(AddressOf Dismiss))
                         f.BeginInvoke(answer, f)
                     End If
@@ -48,7 +51,7 @@ Friend Module Ui
             timer.Stop()
             timer.Dispose()
         End Try
-        Return texts
+        Return Seen
     End Function
 
     Function MessageText(ByVal f As Form) As String

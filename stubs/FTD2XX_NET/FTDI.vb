@@ -38,11 +38,10 @@ Public Class FTDI
     End Class
 
     Private Shared ReadOnly Adapter As New Device
-    Private Opened As Boolean
 
     Public ReadOnly Property IsOpen As Boolean
         Get
-            Return Opened
+            Return Adapter.Owner Is Me
         End Get
     End Property
 
@@ -78,35 +77,32 @@ Public Class FTDI
         Return Open(Attached() AndAlso description = Adapter.ListedDescription)
     End Function
 
+    ''' <summary>One FTDI object at a time holds the adapter; it may open it again.</summary>
     Private Function Open(ByVal found As Boolean) As FT_STATUS
         If Not found Then Return FT_STATUS.FT_DEVICE_NOT_FOUND
         SyncLock Adapter
-            If Not Opened Then
-                If Adapter.OpenHandles = 0 Then Adapter.Load()
-                Adapter.OpenHandles += 1
-                Opened = True
+            If Adapter.Owner Is Nothing Then
+                Adapter.Load()
+                Adapter.Owner = Me
             End If
+            Return If(Adapter.Owner Is Me, FT_STATUS.FT_OK, FT_STATUS.FT_DEVICE_NOT_OPENED)
         End SyncLock
-        Return FT_STATUS.FT_OK
     End Function
 
     Public Function Close() As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         SyncLock Adapter
-            Opened = False
-            Adapter.OpenHandles -= 1
-            If Adapter.OpenHandles = 0 Then
-                Adapter.SetMode(0, 0)
-                Adapter.Rx.Clear()
-                Adapter.Save()
-            End If
+            Adapter.Owner = Nothing
+            Adapter.SetMode(0, 0)
+            Adapter.Rx.Clear()
+            Adapter.Save()
         End SyncLock
         Return FT_STATUS.FT_OK
     End Function
 
     ''' <summary>The adapter enumerates again and so shows the strings its EEPROM now holds.</summary>
     Public Function CyclePort() As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         SyncLock Adapter
             Adapter.SetMode(0, 0)
             Adapter.ListedDescription = Adapter.Eeprom.Description
@@ -116,19 +112,19 @@ Public Class FTDI
     End Function
 
     Public Function GetDeviceType(ByRef DeviceType As FT_DEVICE) As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         DeviceType = FT_DEVICE.FT_DEVICE_232R
         Return FT_STATUS.FT_OK
     End Function
 
     Public Function ReadFT232REEPROM(ByVal ee232r As FT232R_EEPROM_STRUCTURE) As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         CopyEeprom(Adapter.Eeprom, ee232r)
         Return FT_STATUS.FT_OK
     End Function
 
     Public Function WriteFT232REEPROM(ByVal ee232r As FT232R_EEPROM_STRUCTURE) As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         CopyEeprom(ee232r, Adapter.Eeprom)
         Return FT_STATUS.FT_OK
     End Function
@@ -145,10 +141,11 @@ Public Class FTDI
 
     ' Line settings that the emulation does not need are accepted on an open adapter.
     Private Function Accept() As FT_STATUS
-        Return If(Opened, FT_STATUS.FT_OK, FT_STATUS.FT_DEVICE_NOT_OPENED)
+        Return If(IsOpen, FT_STATUS.FT_OK, FT_STATUS.FT_DEVICE_NOT_OPENED)
     End Function
 
     Public Function SetBaudRate(ByVal BaudRate As UInteger) As FT_STATUS
+        If IsOpen Then Adapter.BaudRate = BaudRate
         Return Accept()
     End Function
 
@@ -165,14 +162,14 @@ Public Class FTDI
     End Function
 
     Public Function SetRTS(ByVal Enable As Boolean) As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         Adapter.Rts = Enable
         Return FT_STATUS.FT_OK
     End Function
 
     ''' <summary>Mask bit 1: bytes received; mask bit 4: line status changed.</summary>
     Public Function SetEventNotification(ByVal eventmask As UInteger, ByVal eventhandle As EventWaitHandle) As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         SyncLock Adapter
             Adapter.EventMask = eventmask
             Adapter.EventHandle = eventhandle
@@ -182,7 +179,7 @@ Public Class FTDI
 
     ''' <summary>A break on TX arrives on RX as the break bit (16) of the line status.</summary>
     Public Function SetBreak(ByVal Enable As Boolean) As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         If Enable Then
             SyncLock Adapter
                 Adapter.LineStatus = Adapter.LineStatus Or CByte(16)
@@ -193,7 +190,7 @@ Public Class FTDI
     End Function
 
     Public Function GetLineStatus(ByRef LineStatus As Byte) As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         SyncLock Adapter
             LineStatus = Adapter.LineStatus
             Adapter.LineStatus = 0
@@ -202,7 +199,7 @@ Public Class FTDI
     End Function
 
     Public Function GetRxBytesAvailable(ByRef RxQueue As UInteger) As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         SyncLock Adapter
             RxQueue = CUInt(Adapter.Rx.Count)
         End SyncLock
@@ -211,7 +208,7 @@ Public Class FTDI
 
     ''' <summary>Mode 4 is synchronous bit-bang with the pins of mask as outputs; mode 0 is serial.</summary>
     Public Function SetBitMode(ByVal Mask As Byte, ByVal BitMode As Byte) As FT_STATUS
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         SyncLock Adapter
             Adapter.SetMode(Mask, BitMode)
         End SyncLock
@@ -219,12 +216,13 @@ Public Class FTDI
     End Function
 
     ''' <summary>
-    ''' Serial mode: the bytes come back on RX. Bit-bang mode: each byte yields the pin state sampled
-    ''' just before it is put out.
+    ''' Serial mode: the bytes come back on RX once they have crossed the wire, 11 bits each at the
+    ''' baud rate. Bit-bang mode: each byte yields the pin state sampled just before it is put out.
     ''' </summary>
     Public Function Write(ByVal dataBuffer() As Byte, ByVal numBytesToWrite As Integer, ByRef numBytesWritten As UInteger) As FT_STATUS
         numBytesWritten = 0
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not Adapter.BitBang Then Thread.Sleep(CInt(numBytesToWrite * 11000L \ Adapter.BaudRate))
         SyncLock Adapter
             For i As Integer = 0 To numBytesToWrite - 1
                 If Adapter.BitBang Then
@@ -243,7 +241,7 @@ Public Class FTDI
 
     Public Function Read(ByVal dataBuffer() As Byte, ByVal numBytesToRead As UInteger, ByRef numBytesRead As UInteger) As FT_STATUS
         numBytesRead = 0
-        If Not Opened Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
+        If Not IsOpen Then Return FT_STATUS.FT_DEVICE_NOT_OPENED
         SyncLock Adapter
             Do While numBytesRead < numBytesToRead AndAlso numBytesRead < dataBuffer.Length AndAlso Adapter.Rx.Count > 0
                 dataBuffer(CInt(numBytesRead)) = Adapter.Rx.Dequeue()
@@ -264,12 +262,13 @@ Public Class FTDI
         Public Eeprom As New FT232R_EEPROM_STRUCTURE With {.Description = "FT232R USB UART", .SerialNumber = "STUB0001"}
         Public ListedDescription As String
         Public ListedSerial As String
-        Public OpenHandles As Integer
+        Public Owner As FTDI
         Public Rx As New Queue(Of Byte)
         Public LineStatus As Byte
         Public EventMask As UInteger
         Public EventHandle As EventWaitHandle
         Public Rts As Boolean = True
+        Public BaudRate As UInteger = 9600
         Public BitBang As Boolean
         Public Mask As Byte
         Public Latch As Byte
