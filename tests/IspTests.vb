@@ -1,3 +1,4 @@
+Imports Microsoft.Win32
 Imports WindowsApplication1
 Imports WindowsApplication1.ATMEL_ISP
 
@@ -5,6 +6,7 @@ Imports WindowsApplication1.ATMEL_ISP
 Public Class IspTests
     Implements IDisposable
     Private ReadOnly Forms As WindowsApplication1.My.MyProject.MyForms = WindowsApplication1.My.MyProject.Forms
+    Private ReadOnly Templates As String = Path.Combine(Application.StartupPath, "Data.tpl")
 
     Public Sub New()
         Ui.Init()
@@ -31,34 +33,198 @@ Public Class IspTests
     Private Function Start(ByVal ParamArray answers() As Action(Of Form)) As List(Of String)
         Return Ui.Run(Sub()
                           Forms.AVR_FTDI.Show()
-                          Pump(500)
+                          Application.DoEvents()
                       End Sub, answers)
     End Function
 
-    ''' <summary>The ISP cable's pins in the FT232R dialog, activated as a template of the name.</summary>
-    Private Function Cable(ByVal Optional MISO As String = "RXD (D1)") As Action(Of Form)
+    Private Function Click(ByVal button As Button, ByVal ParamArray answers() As Action(Of Form)) As List(Of String)
+        Return Ui.Run(Sub() button.PerformClick(), answers)
+    End Function
+
+    ''' <summary>
+    ''' The FT232R dialog: the ISP cable's pins (MISO as given), the changes of the test, Aktiviren.
+    ''' </summary>
+    Private Function Cable(Optional ByVal MISO As String = "RXD (D1)", Optional ByVal change As Action(Of FT232R) = Nothing) As Action(Of Form)
         Return Sub(f)
                    Dim d As FT232R = CType(f, FT232R)
                    d.CB_MISO.Text = MISO
                    d.CB_MOSI.Text = "TXD (D0)"
                    d.CB_SCK.Text = "RTS (D2)"
                    d.CB_Reset.Text = "DTR (D4)"
+                   If change IsNot Nothing Then change(d)
                    d.B_Aktiviren.PerformClick()
                End Sub
     End Function
 
-    <Fact>
-    Public Sub ActivatesATemplateAndOpensTheTarget()
+    Private ReadOnly Cancel As Action(Of Form) = Sub(f) CType(f, FT232R).B_Abbrechen.PerformClick()
+
+    ''' <summary>A first start with the cable activated as a new template and the target opened.</summary>
+    Private Sub OpenTarget()
         NewStart()
-        File.Delete(Path.Combine(Application.StartupPath, "Data.tpl"))
-        Dim seen = Start(Cable(), Type("ISP"))
+        File.Delete(Templates)
+        Start(Cable(), Type("ISP"))
+        Assert.Empty(Click(Forms.AVR_FTDI.AVR_open))
+    End Sub
+
+    Private Function Chip() As FTD2XX_NET.FTDI.FT232R_EEPROM_STRUCTURE
+        Dim adapter As New FTD2XX_NET.FTDI
+        Dim eeprom As New FTD2XX_NET.FTDI.FT232R_EEPROM_STRUCTURE
+        adapter.OpenByDescription("FT232R USB UART")
+        adapter.ReadFT232REEPROM(eeprom)
+        adapter.Close()
+        Return eeprom
+    End Function
+
+    <Fact>
+    Public Sub StartRegistersTheExternalToolsOnce()
+        Dim tools As String = "Software\Atmel\AVRStudio\5.0\External Tools"
+        Registry.CurrentUser.CreateSubKey(tools).Close()
+        Try
+            NewStart()
+            Dim seen = Start(AddressOf Dismiss, Cancel)
+            Assert.Equal({"AVR FTDI ISP-Prog wurde in AVRStudio 5.0 registriert"}, seen)
+            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(tools)
+            Assert.Equal(2, CInt(key.GetValue("ToolNumKeys")))
+            Assert.Equal(Application.StartupPath & "\AVR FTDI ISP-Prog.exe", key.GetValue("ToolCmd0"))
+            Assert.Equal("$(ProjectDir) $(ProjectFileName) Clean", key.GetValue("ToolArg1"))
+            NewStart()
+            Dim main As AVR_FTDI = Forms.AVR_FTDI
+            Assert.Empty(Start(Cancel))
+            Assert.Contains("ist mit AVRStudio5.0 verknüpft", main.InfoBox.Text)
+        Finally
+            Registry.CurrentUser.DeleteSubKeyTree("Software\Atmel")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TemplateIsSavedActivatedAndOfferedAtTheNextStart()
+        NewStart()
+        File.Delete(Templates)
+        Dim MOSIOffers As New List(Of String)
+        Start(Cable(change:=Sub(d) MOSIOffers.AddRange(d.CB_MOSI.Items.Cast(Of String))), Type("ISP"))
+        Assert.DoesNotContain("RXD (D1)", MOSIOffers)
+        Assert.Contains("CTS (D3)", MOSIOffers)
         Assert.Equal("FT232R USB UART", FT_Description)
-        Assert.Equal(21, CInt(FT_IOMask))
+        Assert.Equal(&H15, CInt(FT_IOMask))
+        Assert.Equal("RXD (D1)", Forms.AVR_FTDI.MISO_z.Text)
         Assert.True(Forms.AVR_FTDI.AVR_open.Visible)
-        Assert.Contains("TplName = ISP", File.ReadAllText(Path.Combine(Application.StartupPath, "Data.tpl")))
-        seen = Ui.Run(Sub() Forms.AVR_FTDI.AVR_open.PerformClick())
+        Assert.Contains("TplName = ISP" & vbNewLine & "FT232RBeschreibung = FT232R USB UART", File.ReadAllText(Templates))
+        NewStart()
+        Dim main As AVR_FTDI = Forms.AVR_FTDI
+        Dim offered As New List(Of String)
+        Start(Sub(f)
+                  offered.AddRange(CType(f, FT232R).CB_Template.Items.Cast(Of String))
+                  Cancel(f)
+              End Sub)
+        Assert.Equal({"<Neues FT232 Template>", "ISP"}, offered)
+        Assert.True(main.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingTheAdapterAgainAndCancellingKeepsTheOneUsedBefore()
+        OpenTarget()
+        Dim seen = Click(Forms.AVR_FTDI.Button1, Cancel)
         Assert.Empty(seen)
+        Assert.False(Forms.AVR_FTDI.AVR_Fuses.Visible)
+        Assert.True(Forms.AVR_FTDI.AVR_open.Visible)
+        Assert.Equal("FT232R USB UART", FT_Description)
+        Assert.True(FT_Device.IsOpen)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningTheTargetReadsItsSignatureFusesAndCalibration()
+        OpenTarget()
         Assert.Contains("ATmega328P ist geöffnet !!!", Forms.AVR_FTDI.InfoBox.Text)
+        Assert.True(Forms.AVR_FTDI.AVR_Fuses.Visible)
+        Assert.Equal(16384, CInt(AVR.FLASH))
+        Assert.Equal(&HDF, CInt(FHSPIENMask))
+        Assert.Equal("OSCCAL CalibrierByte: 9C", Forms.FuseMap.Calib0.Text)
+        Assert.False(Forms.FuseMap.LBit7.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningWithWrongPinsOrWithoutDeviceFileFails()
+        NewStart()
+        File.Delete(Templates)
+        Start(Cable(MISO:="CTS (D3)"), Type("Falsch"))
+        Assert.Equal({"Fehler Beim Öffnen ! Antwort: FF"}, Click(Forms.AVR_FTDI.AVR_open, AddressOf Dismiss))
+        Assert.True(Forms.AVR_FTDI.AVR_open.Visible)
+        NewStart()
+        File.Delete(Templates)
+        Start(Cable(), Type("ISP"))
+        Dim device As String = Path.Combine(Application.StartupPath, "1E950F.dev")
+        File.Move(device, device & ".weg")
+        Try
+            Assert.Equal({"Das Device mit der Signatur 1E950F ist unbekannt !"}, Click(Forms.AVR_FTDI.AVR_open, AddressOf Dismiss))
+        Finally
+            File.Move(device & ".weg", device)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FuseSetupChangesTheFusesThatLinesOffWrites()
+        OpenTarget()
+        Dim ext, high As Byte
+        Dim clock As String = ""
+        Click(Forms.AVR_FTDI.AVR_Fuses,
+              Sub(f)
+                  Dim m As FuseMap = CType(f, FuseMap)
+                  m.UFF3.SelectedIndex = 2
+                  ext = AT_FExtBit_New
+                  m.FHighBit3.Checked = Not m.FHighBit3.Checked
+                  high = AT_FHighBit_New
+                  clock = m.UFF1.Text
+                  m.ComboBox1.SelectedIndex = 1
+                  m.Button1.PerformClick()
+              End Sub)
+        Assert.Equal(&HFD, CInt(ext))
+        Assert.Equal(AT_FHighBit_Last Xor 8, CInt(high))
+        Assert.Equal("Int. RC-Oszillator 8 MHz, 6 CK + 65 ms", clock)
+        Assert.Equal(1984, FT_BaudRate)
+        Assert.True(FT_FuseReprog)
+        Assert.True(Forms.AVR_FTDI.AVR_FLASHread.Visible)
+        Click(Forms.AVR_FTDI.AVRLinesOff)
+        Assert.Equal(&HFD, CInt(AT_FExtBit_Last))
+        Assert.Contains("Extended Fuse: FF -> FD geschrieben", Forms.AVR_FTDI.InfoBox.Text)
+        Assert.True(Forms.AVR_FTDI.AVR_open.Visible)
+        Assert.False(FT_FuseReprog)
+        Click(Forms.AVR_FTDI.AVR_open)
+        Assert.Equal(&HFD, CInt(AT_FExtBit_Last))
+        AT_FExtBit_New = &HFF
+        AT_FHighBit_New = AT_FHighBit_Last Xor 8
+        Forms.FuseMap.SetNewFuse()
+    End Sub
+
+    <Fact>
+    Public Sub EraseClearsTheChipAndReadsTheFusesAgain()
+        OpenTarget()
+        AVR.EEPROMBuffer(0) = &H12
+        AT_WriteEEPROM(AVR.EEPROMBuffer)
+        AT_FLowBit_Last = 0
+        Click(Forms.AVR_FTDI.AVREras)
+        Assert.Contains("ATmega328P ist gelöscht !!!", Forms.AVR_FTDI.InfoBox.Text)
         Assert.Equal(&H62, CInt(AT_FLowBit_Last))
+        AT_ReadEEPROM()
+        Assert.Equal(&HFF, CInt(AVR.EEPROMBuffer(0)))
+    End Sub
+
+    <Fact>
+    Public Sub ClockPinsRewriteTheAdapterEepromThatClosingRestores()
+        NewStart()
+        File.Delete(Templates)
+        Start(Cable(change:=Sub(d)
+                                d.CB_CLK_6.Text = "CBUS0"
+                                d.CB_Reconfig.Checked = True
+                            End Sub), Type("Takt"))
+        Assert.Contains("Der EEPROM des FT232R wurde reconfiguriert !", Forms.AVR_FTDI.InfoBox.Text)
+        Dim eeprom As New FTD2XX_NET.FTDI.FT232R_EEPROM_STRUCTURE
+        FT_Device.ReadFT232REEPROM(eeprom)
+        Assert.Equal(FTD2XX_NET.FTDI.FT_CBUS_OPTIONS.FT_CBUS_CLK6, CType(eeprom.Cbus0, FTD2XX_NET.FTDI.FT_CBUS_OPTIONS))
+        Assert.True(FT_Device.IsOpen)
+        Dim main As AVR_FTDI = Forms.AVR_FTDI
+        main.Close()
+        Assert.False(FT_Device.IsOpen)
+        Assert.Contains("Der EEPROM des FT232R wurde wieder hergestellt !", main.InfoBox.Text)
+        Assert.Equal(0, CInt(Chip().Cbus0))
     End Sub
 End Class
