@@ -227,4 +227,93 @@ Public Class IspTests
         Assert.Contains("Der EEPROM des FT232R wurde wieder hergestellt !", main.InfoBox.Text)
         Assert.Equal(0, CInt(Chip().Cbus0))
     End Sub
+
+    Private ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "IspTests")
+
+    ''' <summary>An Intel-hex file of the records given without their checksums, and the end record.</summary>
+    Private Function HexFile(ByVal name As String, ByVal ParamArray records() As String) As String
+        Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Work, name)))
+        Dim file As String = Path.Combine(Work, name)
+        IO.File.WriteAllText(file, String.Concat(records.Select(Function(r) CsAdd(r))) & ":00000001FF" & vbNewLine)
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub ReadingTheChipFillsTheBuffers()
+        OpenTarget()
+        AT_Erase()
+        Array.Clear(AVR.EEPROMBuffer, 0, AVR.EEPROMBuffer.Length)
+        AVR.EEPROMBuffer(5) = &HA5
+        AT_WriteEEPROM(AVR.EEPROMBuffer)
+        Array.Clear(AVR.EEPROMBuffer, 0, AVR.EEPROMBuffer.Length)
+        Click(Forms.AVR_FTDI.AVR_Fuses, AddressOf Dismiss)
+        Click(Forms.AVR_FTDI.AVR_EEPROMread)
+        Assert.Equal(&HA5, CInt(AVR.EEPROMBuffer(5)))
+        Assert.Contains("00000: 00 00 00 00 00 A5 00 00", Forms.AVR_FTDI.InfoBox.Text)
+        Assert.True(Forms.AVR_FTDI.AVR_EEPROMwrite.Visible)
+        Click(Forms.AVR_FTDI.AVR_FLASHread)
+        Assert.All(AVR.FLASHBuffer, Sub(word) Assert.Equal(&HFFFF, CInt(word)))
+        Assert.Contains("03FF8: FFFF FFFF FFFF FFFF FFFF FFFF FFFF FFFF", Forms.AVR_FTDI.InfoBox.Text)
+        Assert.True(Forms.AVR_FTDI.FLASHBufWrite.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub FilesLoadIntoTheBuffersAndAreWrittenPageByPage()
+        OpenTarget()
+        AT_Erase()
+        Click(Forms.AVR_FTDI.AVR_Fuses, AddressOf Dismiss)
+        Dim hex As String = HexFile("blink.hex", ":040000000C943400", ":02008000FECF")
+        Assert.Empty(Click(Forms.AVR_FTDI.FLASH_open, Choose(hex)))
+        Assert.Equal(&H940C, CInt(AVR.FLASHBuffer(0)))
+        Assert.Equal(&HCFFE, CInt(AVR.FLASHBuffer(64)))
+        Assert.Equal(&HFFFF, CInt(AVR.FLASHBuffer(2)))
+        Assert.Equal("FLASH-Puffer: " & hex, Forms.AVR_FTDI.FLASHData.Text)
+        Click(Forms.AVR_FTDI.AVR_FLASHwrite)
+        Assert.Contains("256Byte in ", Forms.AVR_FTDI.InfoBox.Text)
+        Assert.Contains(" geschrieben und geprüft", Forms.AVR_FTDI.InfoBox.Text)
+        Dim eep As String = HexFile("blink.eep", ":03001000010203")
+        Assert.Empty(Click(Forms.AVR_FTDI.EEPROM_open, Choose(eep)))
+        Assert.Equal(2, CInt(AVR.EEPROMBuffer(17)))
+        Click(Forms.AVR_FTDI.AVR_EEPROMwrite)
+        Assert.Contains("4Byte in ", Forms.AVR_FTDI.InfoBox.Text)
+        AT_ReadFlash()
+        Assert.Equal(&HCFFE, CInt(AVR.FLASHBuffer(64)))
+        AT_ReadEEPROM()
+        Assert.Equal(3, CInt(AVR.EEPROMBuffer(18)))
+    End Sub
+
+    <Fact>
+    Public Sub BrokenOrCancelledFilesKeepTheBuffer()
+        OpenTarget()
+        Click(Forms.AVR_FTDI.AVR_Fuses, AddressOf Dismiss)
+        Assert.Empty(Click(Forms.AVR_FTDI.FLASH_open, Choose(HexFile("gut.hex", ":020000001234"))))
+        Dim bad As String = Path.Combine(Work, "schlecht.hex")
+        File.WriteAllText(bad, ":020000001234B9" & vbNewLine & ":00000001FF")
+        Assert.Equal({"Fehlerhaftes FLASH-File !"}, Click(Forms.AVR_FTDI.FLASH_open, Choose(bad), AddressOf Dismiss))
+        Click(Forms.AVR_FTDI.FLASH_open, Sub(f) f.Close())
+        Assert.Equal("FLASH-Puffer: " & bad, Forms.AVR_FTDI.FLASHData.Text)
+        Dim big As String = HexFile("gross.eep", ":0104000011")
+        Assert.Equal({"Fehlerhaftes EEPROM-File !"}, Click(Forms.AVR_FTDI.EEPROM_open, Choose(big), AddressOf Dismiss))
+    End Sub
+
+    <Fact>
+    Public Sub SavedBuffersLoadBackTheSame()
+        OpenTarget()
+        Click(Forms.AVR_FTDI.AVR_Fuses, AddressOf Dismiss)
+        Click(Forms.AVR_FTDI.FLASH_open, Choose(HexFile("blink.hex", ":040000000C943400", ":027FFE00FECF")))
+        Dim saved As String = Path.Combine(Work, "gesichert.hex")
+        File.Delete(saved)
+        Click(Forms.AVR_FTDI.FLASHBufWrite, Choose(saved))
+        Dim again(AVR.FLASH - 1) As UInt16
+        Assert.True(Intel_ReadWord(saved, again))
+        Assert.Equal(AVR.FLASHBuffer, again)
+        Click(Forms.AVR_FTDI.EEPROM_open, Choose(HexFile("daten.eep", ":0203FE00ABCD")))
+        saved = Path.Combine(Work, "gesichert.eep")
+        File.Delete(saved)
+        Click(Forms.AVR_FTDI.EEPROMBufWrite, Choose(saved))
+        Dim bytes(AVR.EEPROM - 1) As Byte
+        Assert.True(Intel_ReadByte(saved, bytes))
+        Assert.Equal(AVR.EEPROMBuffer, bytes)
+        Assert.Equal(&HCD, CInt(bytes(1023)))
+    End Sub
 End Class

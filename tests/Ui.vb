@@ -76,6 +76,15 @@ Friend Module Ui
                End Sub
     End Function
 
+    ''' <summary>Types the full path into a file dialog's "File name" and presses Open or Save.</summary>
+    Function Choose(ByVal file As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim controls = f.Controls.Cast(Of Control)()
+                   controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                   controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+               End Sub
+    End Function
+
     Function Find(Of T As Control)(ByVal parent As Control) As T
         For Each c As Control In parent.Controls
             If TypeOf c Is T Then Return CType(c, T)

@@ -397,7 +397,7 @@ Module ATMEL_ISP
         write = 0
         dataread = 0
         N1 = 0
-        If pointer > 0 Then
+        If pointer >= 0 Then
             If AVR.FLASHblock = 0 Then
                 AT_Add_Command(AT_Write_Program_Memory_Low + Writes(N1) * 256 + Daten(Writes(N1)) Mod 256, OutBufferPointer)
                 AT_Add_Command(AT_Write_Program_Memory_High + Writes(N1) * 256 + (Daten(Writes(N1)) >> 8), OutBufferPointer)
@@ -638,7 +638,7 @@ Module ATMEL_ISP
         write = 0
         dataread = 0
         N1 = 0
-        If pointer > 0 Then
+        If pointer >= 0 Then
             If AVR.EEPROMblock = 0 Then
                 AT_Add_Command(AT_Write_EEPROM + Writes(N1) * 256 + Daten(Writes(N1)), OutBufferPointer)
                 AT_SCKPause(64, OutBufferPointer)

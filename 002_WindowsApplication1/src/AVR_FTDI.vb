@@ -199,7 +199,7 @@ Public Class AVR_FTDI
         AVR_Soll.Name = Mid(Data, start, length)
 
 
-        If Not My.Computer.FileSystem.FileExists(Path_Projekt + Name_Main + ".hex") Then
+        If Not My.Computer.FileSystem.FileExists(Path_Projekt + "default/" + Name_Main + ".hex") Then
             MsgBox("Kein Projekt vorhamden !")
             Exit Sub
         End If
@@ -254,6 +254,10 @@ Public Class AVR_FTDI
             Else
                 FT232R.TplEntry.Reconfig = False
             End If
+            ' The adapter the project expects; FT232Select offers to match an attached one to it.
+            FT232R.OpendDescription = FT232R.TplEntry.FT232RBeschreibung
+            FT232Select.FT232R_Check()
+            If FT232Select.Texit Then Exit Sub
             FT232R.Aktivate_Template(FT232R.TplEntry)
 
             FT_Device.InTransferSize(&HFFFFUI)
@@ -288,7 +292,6 @@ Public Class AVR_FTDI
         Else
 
 
-            FT232R.LoadTpl()
             FT232R.ShowDialog()
 
 

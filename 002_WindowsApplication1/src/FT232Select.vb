@@ -10,8 +10,8 @@ Public Class FT232Select
 
 
     Sub FT232R_Check()
-        ' This stays True unless one of the two take-over buttons clears it, so any other way of
-        ' closing this dialog also closes the main window.
+        ' This stays True unless a matching FT232R is attached or one of the two take-over buttons
+        ' clears it, so any other way of closing this dialog also closes the main window.
         Texit = True
         FT_Description_Fuses.Text = FT232R.OpendDescription
         FT_Serial_fuses.Text = FT232R.TplEntry.FT232RSeriennummer
@@ -26,8 +26,11 @@ Public Class FT232Select
             If ftdiDeviceList(Cnt).Type = FTDI.FT_DEVICE.FT_DEVICE_232R Then
 
                 ' An attached FT232R that already carries the project's description ends the check
-                ' before the dialog is shown, so the main window stays open.
-                If ftdiDeviceList(Cnt).Description = FT232R.OpendDescription Then Return
+                ' before the dialog is shown, so the main window stays open and programming goes on.
+                If ftdiDeviceList(Cnt).Description = FT232R.OpendDescription Then
+                    Texit = False
+                    Return
+                End If
                 CB_Devices.Items.Add("Dev " + Cnt.ToString + ": " + ftdiDeviceList(Cnt).Description)
 
             End If

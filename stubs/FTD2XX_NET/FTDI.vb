@@ -434,13 +434,13 @@ Public Class FTDI
                 Case &H40 : PageBuffer(b3 Mod PageWords) = (PageBuffer(b3 Mod PageWords) And &HFF00US) Or b4
                 Case &H48 : PageBuffer(b3 Mod PageWords) = (PageBuffer(b3 Mod PageWords) And &HFFUS) Or (CUShort(b4) << 8)
                 Case &H4C
-                    Dim page As Integer = (address Mod Flash.Length) \ PageWords * PageWords
+                    Dim page As Integer = ((address Mod Flash.Length) \ PageWords) * PageWords
                     Array.Copy(PageBuffer, 0, Flash, page, PageWords)
                     Fill(PageBuffer, &HFFFFUS)
                 Case &HC0 : Eeprom(address Mod Eeprom.Length) = b4
                 Case &HC1 : EepromBuffer(b3 Mod EepromPage) = b4
                 Case &HC2
-                    Dim page As Integer = (address Mod Eeprom.Length) \ EepromPage * EepromPage
+                    Dim page As Integer = ((address Mod Eeprom.Length) \ EepromPage) * EepromPage
                     For i As Integer = 0 To EepromPage - 1
                         If EepromBuffer(i) >= 0 Then Eeprom(page + i) = CByte(EepromBuffer(i))
                     Next
