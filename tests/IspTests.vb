@@ -316,4 +316,128 @@ Public Class IspTests
         Assert.Equal(AVR.EEPROMBuffer, bytes)
         Assert.Equal(&HCD, CInt(bytes(1023)))
     End Sub
+    <Fact>
+    Public Sub OnlyPagesWithDataAreWrittenEvenASinglePage()
+        OpenTarget()
+        AT_Erase()
+        For i As Integer = 0 To AVR.FLASH - 1
+            AVR.FLASHBuffer(i) = FT_USBBuffer
+        Next
+        AVR.FLASHBuffer(0) = 1
+        Assert.True(AT_WriteFlash(AVR.FLASHBuffer))
+        AVR.FLASHBuffer(0) = FT_USBBuffer
+        AVR.FLASHBuffer(3 * 64 + 5) = &HBEEF
+        Forms.AVR_FTDI.InfoBox.Clear()
+        Assert.True(AT_WriteFlash(AVR.FLASHBuffer))
+        Assert.Contains("128Byte in ", Forms.AVR_FTDI.InfoBox.Text)
+        AT_ReadFlash()
+        Assert.Equal(1, CInt(AVR.FLASHBuffer(0)))
+        Assert.Equal(&HBEEF, CInt(AVR.FLASHBuffer(3 * 64 + 5)))
+    End Sub
+
+    <Fact>
+    Public Sub IntelHexRecordsAreCheckedPlacedAndBounded()
+        Dim words(32775) As UInt16
+        Dim segmented As String = HexFile("segment.hex", ":020000021000", ":0400000034127856")
+        Assert.True(Intel_ReadWord(segmented, words))
+        Assert.Equal(&H1234, CInt(words(32768)))
+        Assert.Equal(&H5678, CInt(words(32769)))
+        Assert.Equal(FT_USBBuffer, CInt(words(0)))
+        Dim small(16383) As UInt16
+        Assert.False(Intel_ReadWord(segmented, small))
+        Dim bad As String = Path.Combine(Work, "pruefsumme.hex")
+        File.WriteAllText(bad, ":0200000012349B" & vbNewLine & ":00000001FF")
+        Assert.False(Intel_ReadWord(bad, small))
+        Dim open As String = Path.Combine(Work, "ohneende.hex")
+        File.WriteAllText(open, CsAdd(":020000001234"))
+        Assert.False(Intel_ReadWord(open, small))
+    End Sub
+
+    <Fact>
+    Public Sub DeviceFileKeysTakeTheFirstMatchAndDropEveryEquals()
+        FT_FlagSetup = "FLASH = 16384" & vbCrLf & "FLASHblock = 64" & vbCrLf & "Name=AT=mega" & vbLf & "UFF1_0 = Takt / 1 # xxxxxxxx 11x0xxxx xxxxxxxx xxxxxxx1"
+        Assert.Equal("16384", AT_Get_Name("FLASH"))
+        Assert.Equal("64", AT_Get_Name("FLASHblock"))
+        Assert.Equal("ATmega", AT_Get_Name("Name"))
+        Assert.Equal("", AT_Get_Name("SRAM"))
+        Dim entry As UFFSt = AT_Get_UFF_Entry(AT_Get_Name("UFF1_0"))
+        Assert.Equal("Takt / 1", entry.ItemName)
+        Assert.Equal({&HFF, 0, &H2F, &HC0, &HFF, 0, &HFE, 1}, {CInt(entry.LBMask), entry.LBData, entry.FLMask, entry.FLData, entry.FHMask, entry.FHData, entry.FXMask, entry.FXData})
+        Assert.Equal("", AT_Get_UFF_Entry("ohne Raute").ItemName)
+    End Sub
+
+    <Fact>
+    Public Sub NamedSettingsShowTheirLastMatchOrUnbekannt()
+        Forms.FuseMap = Nothing
+        UFFArray.Clear()
+        UFFArray.Add(New UFFSt With {.ItemName = "A", .UFFDD = 1, .LBMask = &HFF, .FLMask = &H3F, .FLData = &H80, .FHMask = &HFF, .FXMask = &HFF})
+        UFFArray.Add(New UFFSt With {.ItemName = "B", .UFFDD = 1, .LBMask = &HFF, .FLMask = &HFF, .FHMask = &HFF, .FXMask = &HFF})
+        UFFArray.Add(New UFFSt With {.ItemName = "C", .UFFDD = 2, .LBMask = &HFF, .FLData = &H62, .FHMask = &HFF, .FXMask = &HFF})
+        AT_Fuses2UFF(&HFF, &H80, &HFF, &HFF)
+        Assert.Equal({"B", "Unbekannt"}, {Forms.FuseMap.UFF1.Text, Forms.FuseMap.UFF2.Text})
+        AT_Fuses2UFF(&HFF, &H62, &HFF, &HFF)
+        Assert.Equal({"B", "C"}, {Forms.FuseMap.UFF1.Text, Forms.FuseMap.UFF2.Text})
+        UFFArray.Clear()
+    End Sub
+
+    <Fact>
+    Public Sub FT232SelectMatchesTheAdapterToTheProject()
+        NewStart()
+        File.Delete(Templates)
+        Start(Cable(), Type("ISP"))
+        Dim main As AVR_FTDI = Forms.AVR_FTDI
+        Try
+            Forms.FT232R.OpendDescription = "Projekt-Adapter"
+            Forms.FT232R.TplEntry.FT232RSeriennummer = "PRJ00001"
+            Ui.Run(Sub() Forms.FT232Select.FT232R_Check(), Sub(f) CType(f, FT232Select).Button1.PerformClick())
+            Assert.False(Forms.FT232Select.Texit)
+            Dim list(0) As FTD2XX_NET.FTDI.FT_DEVICE_INFO_NODE
+            FT_Device.GetDeviceList(list)
+            Assert.Equal({"Projekt-Adapter", "PRJ00001"}, {list(0).Description, list(0).SerialNumber})
+            Forms.FT232R.OpendDescription = "Anderes Projekt"
+            Ui.Run(Sub() Forms.FT232Select.FT232R_Check(), Sub(f) CType(f, FT232Select).Button2.PerformClick())
+            Assert.Equal("Projekt-Adapter", Forms.FT232R.OpendDescription)
+            Assert.Equal("PRJ00001", Forms.FT232R.TplEntry.FT232RSeriennummer)
+            Forms.FT232R.OpendDescription = "Anderes Projekt"
+            Ui.Run(Sub()
+                       Forms.FT232Select.FT232R_Check()
+                       Application.DoEvents()
+                   End Sub, Sub(f) CType(f, FT232Select).Button3.PerformClick())
+            Assert.True(Forms.FT232Select.Texit)
+            Assert.True(WaitUntil(Function() main.IsDisposed))
+        Finally
+            Dim adapter As New FTD2XX_NET.FTDI
+            adapter.OpenByDescription("Projekt-Adapter")
+            adapter.WriteFT232REEPROM(New FTD2XX_NET.FTDI.FT232R_EEPROM_STRUCTURE With {.Description = "FT232R USB UART", .SerialNumber = "STUB0001"})
+            adapter.CyclePort()
+            adapter.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AvrStudioModeProgramsTheProjectWithItsFusesFile()
+        NewStart()
+        Dim project As String = Path.Combine(Work, "Projekt") & "/"
+        HexFile("Projekt/default/Blink.hex", ":040000000C943400", ":02008000FECF")
+        HexFile("Projekt/default/Blink.eep", ":020000004711")
+        File.WriteAllText(project & "Blink.avrgccproj", "<Project><avrdevice>ATmega328P</avrdevice><OutputFile>Blink.elf</OutputFile></Project>")
+        File.WriteAllText(project & "Blink.fuses", String.Join(vbCrLf, {"AF_LockBits = FF", "AF_FuseBits = E2", "AF_HighFuseBits = D9",
+            "AF_ExtFuseBits = FF", "FF_LockBits = FF", "FF_FuseBits = 62", "FF_HighFuseBits = D9", "FF_ExtFuseBits = FF", "Speed = 248",
+            "IOMask = 15", "TplName = ISP", "FT232RBeschreibung = FT232R USB UART", "FT232RSeriennummer = STUB0001", "MISO = RXD (D1)",
+            "MOSI = TXD (D0)", "SCK = RTS (D2)", "Reset = DTR (D4)", "VCC = Optional", "CLK6 = Optional", "CLK12 = Optional", "Reconfig = False"}))
+        Dim run As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Application.StartupPath, "AVR FTDI ISP-Prog.exe") & """ """ & project & """ Blink.avrgccproj") With {.UseShellExecute = False})
+        Try
+            Assert.True(run.WaitForExit(60000))
+        Finally
+            If Not run.HasExited Then run.Kill()
+        End Try
+        OpenTarget()
+        Assert.Equal(&HE2, CInt(AT_FLowBit_Last))
+        AT_ReadFlash()
+        Assert.Equal({&H940C, &H34, &HFFFF, &HCFFE}, {CInt(AVR.FLASHBuffer(0)), AVR.FLASHBuffer(1), AVR.FLASHBuffer(2), AVR.FLASHBuffer(64)})
+        AT_ReadEEPROM()
+        Assert.Equal({&H47, &H11, &HFF}, {CInt(AVR.EEPROMBuffer(0)), AVR.EEPROMBuffer(1), AVR.EEPROMBuffer(2)})
+        AT_FLowBit_New = &H62
+        Forms.FuseMap.SetNewFuse()
+    End Sub
 End Class
