@@ -254,7 +254,8 @@ Public Class AVR_FTDI
             Else
                 FT232R.TplEntry.Reconfig = False
             End If
-            ' The adapter the project expects; FT232Select offers to match an attached one to it.
+            ' The adapter the project expects; FT232Select offers to match an attached one to it and
+            ' ends the program when the user gives up.
             FT232R.OpendDescription = FT232R.TplEntry.FT232RBeschreibung
             FT232Select.FT232R_Check()
             If FT232Select.Texit Then Exit Sub
