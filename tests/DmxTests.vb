@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports DMX
 
 ''' <summary>The light desk, through its default Form1 as the program creates it.</summary>

@@ -1,4 +1,3 @@
-Imports Microsoft.Win32
 Imports WindowsApplication1
 Imports WindowsApplication1.ATMEL_ISP
 

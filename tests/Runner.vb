@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Runs xunit's console runner on this assembly inside a process started without arguments: the
 ''' programmer takes its start mode from the command line, and finds its files beside the exe that

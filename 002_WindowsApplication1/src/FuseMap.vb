@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' Dialog of the target's lock and fuse bytes. A checked box is a programmed bit (0); UFF1 to UFF6
 ''' offer the named settings of the device file, and ComboBox1 the target's clock in kHz.
@@ -131,7 +129,7 @@ Public Class FuseMap
         Dim OutBufferPointer As UInt16 = 0
         AT_Add_Command(Command + NewByte, OutBufferPointer)
         AT_CommandEx(OutBufferPointer)
-        Thread.Sleep(10)
+        Threading.Thread.Sleep(10)
         Return vbNewLine & Title & ": " & Hex(LastByte) & " -> " & Hex(NewByte) & " geschrieben"
     End Function
 

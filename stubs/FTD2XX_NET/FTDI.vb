@@ -5,9 +5,6 @@
 ' TXD (D0), MISO on RXD (D1), SCK on RTS (D2), Reset on DTR (D4).
 ' Settings: FTD2XX_STUB_DEVICES=0 detaches the adapter; FTD2XX_STUB_STATE names the file that keeps
 ' the adapter's EEPROM strings and the chip's memories between runs (default: a file in the temp folder).
-Imports System.IO
-Imports System.Threading
-
 Public Class FTDI
     Public Enum FT_STATUS
         FT_OK = 0
