@@ -8,18 +8,18 @@
 Public Class FTDI
     Public Enum FT_STATUS
         FT_OK = 0
-        FT_DEVICE_NOT_FOUND = 2
-        FT_DEVICE_NOT_OPENED = 3
+        FT_DEVICE_NOT_FOUND = 1
+        FT_DEVICE_NOT_OPENED = 2
     End Enum
 
     Public Enum FT_DEVICE
-        FT_DEVICE_UNKNOWN = 3
-        FT_DEVICE_232R = 5
+        FT_DEVICE_232R = 1
     End Enum
 
+    ''' <summary>Functions of a CBUS pin; 0, the stand-in's own default, is none of these.</summary>
     Public Enum FT_CBUS_OPTIONS As Byte
-        FT_CBUS_CLK12 = 11
-        FT_CBUS_CLK6 = 12
+        FT_CBUS_CLK12 = 1
+        FT_CBUS_CLK6 = 2
     End Enum
 
     Public Class FT_DEVICE_INFO_NODE
@@ -296,7 +296,7 @@ Public Class FTDI
 
         Public Sub Drive()
             Dim state As Byte = PinState()
-            Chip.Pins((state And 1) <> 0, (state And 4) <> 0, (state And 16) = 0 AndAlso (Mask And 16) <> 0)
+            Chip.Pins((state And 1) <> 0, (state And 4) <> 0, (state And 16) = 0)
         End Sub
 
         Private Shared Function StatePath() As String
@@ -320,8 +320,8 @@ Public Class FTDI
 
         Public Sub Save()
             Using writer As New BinaryWriter(File.Create(StatePath()))
-                writer.Write(Eeprom.Description)
-                writer.Write(Eeprom.SerialNumber)
+                writer.Write(If(Eeprom.Description, ""))
+                writer.Write(If(Eeprom.SerialNumber, ""))
                 writer.Write(New Byte() {Eeprom.Cbus0, Eeprom.Cbus1, Eeprom.Cbus2, Eeprom.Cbus3, Eeprom.Cbus4})
                 writer.Write(Chip.Fuses)
                 Dim flashBytes(Chip.Flash.Length * 2 - 1) As Byte
