@@ -120,6 +120,26 @@ Public Class IspTests
     End Sub
 
     <Fact>
+    Public Sub NewTemplateBesideASavedOneKeepsItsPinsAndName()
+        NewStart()
+        File.Delete(Templates)
+        Start(Cable(), Type("ISP"))
+        NewStart()
+        Start(Cable(MISO:="CTS (D3)"), Type("SWAP"))
+        Assert.Equal("SWAP", Forms.FT232R.TplEntry.TplName)
+        Assert.Equal("CTS (D3)", Forms.FT232R.TplEntry.MISO)
+        Dim saved As String = File.ReadAllText(Templates)
+        Assert.Contains("TplName = ISP" & vbNewLine & "FT232RBeschreibung = FT232R USB UART" & vbNewLine & "FT232RSeriennummer = STUB0001" & vbNewLine & "MISO = RXD (D1)", saved)
+        Assert.Contains("TplName = SWAP" & vbNewLine & "FT232RBeschreibung = FT232R USB UART" & vbNewLine & "FT232RSeriennummer = STUB0001" & vbNewLine & "MISO = CTS (D3)", saved)
+        NewStart()
+        Dim refused = Start(Sub(f)
+                                Cable()(f)
+                                Cancel(f)
+                            End Sub, Type("ISP"))
+        Assert.Equal({"Das Template ISP existiert schon !"}, refused)
+    End Sub
+
+    <Fact>
     Public Sub ChoosingTheAdapterAgainAndCancellingKeepsTheOneUsedBefore()
         OpenTarget()
         Dim seen = Click(Forms.AVR_FTDI.Button1, Cancel)

@@ -138,6 +138,7 @@ Public Class AVR_FTDI
             FT232R.ShowDialog()
 
             If FT_Description = "" Then
+                Close()
                 Exit Sub
             End If
 
@@ -297,6 +298,7 @@ Public Class AVR_FTDI
 
 
             If FT_Description = "" Then
+                Close()
                 Exit Sub
             End If
 
@@ -366,6 +368,7 @@ Public Class AVR_FTDI
         StopPanel.Visible = True
         LabelMo.Visible = True
         Refresh()
+        Application.DoEvents()
         'End Platz für Stopbutton
 
         InfoBox.AppendText(ControlChars.CrLf + Name_Main + ".hex:" + ControlChars.CrLf)

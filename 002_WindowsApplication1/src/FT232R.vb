@@ -449,8 +449,8 @@ Public Class FT232R
                 If CB_Template.SelectedIndex = -1 Then
                     CB_Template.Items.Add(TestName)
                     CB_Template.Text = TestName
-                    TplEntry.TplName = TestName
-                    Tpls.Add(TplEntry)
+                    CurrentTemplate.TplName = TestName
+                    Tpls.Add(CurrentTemplate)
                 Else
                     MsgBox("Das Template " & TestName & " existiert schon !")
                     Exit Sub
@@ -769,9 +769,9 @@ Public Class FT232R
 
     ''' <summary>
     ''' A non-empty FT_Description means a template was activated. Otherwise the previous device is
-    ''' reopened, and if that fails or there was none, the main form is closed as well. That close is
-    ''' posted: the main form is disabled while this dialog is modal, and a disabled form under Mono
-    ''' does not close.
+    ''' reopened, and if that fails or there was none, the main form is closed as well. Under Mono
+    ''' that close has no effect while this dialog is modal, so AVR_FTDI_Shown closes the main form
+    ''' itself when the dialog returns without a device.
     ''' </summary>
     Private Sub FT232R_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If FT_Description = "" Then
@@ -779,10 +779,10 @@ Public Class FT232R
                 FT_Description = LastDescription
                 If FTDI.FT_STATUS.FT_OK <> FT_Device.OpenByDescription(FT_Description) Then
                     FT_Description = ""
-                    AVR_FTDI.BeginInvoke(New MethodInvoker(AddressOf AVR_FTDI.Close))
+                    AVR_FTDI.Close()
                 End If
             Else
-                AVR_FTDI.BeginInvoke(New MethodInvoker(AddressOf AVR_FTDI.Close))
+                AVR_FTDI.Close()
             End If
         End If
     End Sub

@@ -57,7 +57,7 @@ Public Class FT232Select
     
     Private Sub FT232Select_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         If Texit = True Then
-            ' Posted, as in FT232R_FormClosing: the main form closes once this modal dialog is gone.
+            ' Posted: the main form closes once this modal dialog is gone.
             AVR_FTDI.BeginInvoke(New MethodInvoker(AddressOf AVR_FTDI.Close))
         End If
     End Sub
