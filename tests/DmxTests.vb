@@ -56,7 +56,15 @@ Public Class DmxTests
 
     <Fact>
     Public Sub FadersAreSentAndTheFrameComesBack()
-        Dim f As Form1 = Started()
+        Dim f As Form1 = Desk()
+        Dim other As New FTD2XX_NET.FTDI
+        other.OpenBySerialNumber(f.DMX_FTDI_Serial)
+        Dim seen = Ui.Run(Sub() f.Start.PerformClick(), AddressOf Dismiss)
+        other.Close()
+        Assert.Equal({"Der gewählte FT232R kann nicht geöffnet werden !"}, seen)
+        Assert.True(f.Start.Enabled)
+        Assert.False(f.DMX_EVENTS.IsBusy)
+        f.Start.PerformClick()
         Assert.False(f.Start.Enabled)
         Assert.True(f.DMX_FTDI.IsOpen)
         Move(f.OutKanal3, 200)

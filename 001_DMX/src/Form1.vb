@@ -53,6 +53,10 @@ Public Class Form1
         Dim myFTDI_RC As FTD2XX_NET.FTDI.FT_STATUS
 
         myFTDI_RC = DMX_FTDI.OpenBySerialNumber(DMX_FTDI_Serial)
+        If myFTDI_RC <> FTD2XX_NET.FTDI.FT_STATUS.FT_OK Then
+            MsgBox("Der gewählte FT232R kann nicht geöffnet werden !")
+            Exit Sub
+        End If
         myFTDI_RC = DMX_FTDI.SetBaudRate(250000)
         ' 8 data bits, 2 stop bits, no parity.
         myFTDI_RC = DMX_FTDI.SetDataCharacteristics(8, 2, 0)

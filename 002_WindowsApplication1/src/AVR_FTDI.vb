@@ -57,6 +57,7 @@ Public Class AVR_FTDI
                 ' matches, whatever its folder. One match skips registering both entries.
                 If Microsoft.VisualBasic.Right(KeyAVRStduio5.GetValue("ToolCmd" + i.ToString, 0), 21) = "AVR FTDI ISP-Prog.exe" Then
                     InfoBox.AppendText("Hinweis: AVR FTDI ISP-Prog ist mit AVRStudio5.0 verknüpft!" + ControlChars.CrLf)
+                    KeyAVRStduio5.Close()
                     Exit Sub
                 End If
 

@@ -524,6 +524,7 @@ Public Class FT232R
         FT_Device.GetDeviceType(EEP)
 
         If EEP <> FTDI.FT_DEVICE.FT_DEVICE_232R Then
+            FT_Device.Close()
             Me.Close()
             MsgBox("!!!! Panischer Abbruch !!!!" & vbNewLine & "Das Device ist kein FT232R !")
             Aktivate_Template = False
@@ -532,6 +533,7 @@ Public Class FT232R
 
         ' EEProm Probelesen
         If FT_Device.ReadFT232REEPROM(New_EEPROM_Data) Then
+            FT_Device.Close()
             Me.Close()
             MsgBox("!!!! Panischer Abbruch !!!!" & vbNewLine & "Der EEPROM des FT232R ist nicht lesbar !")
             Aktivate_Template = False
@@ -586,7 +588,8 @@ Public Class FT232R
         End Select
 
         ' This must run before the next loop because the SCK and Reset values are built on
-        ' AT_PowerOn.
+        ' AT_PowerOn, which stays 0 when VCC is optional.
+        AT_PowerOn = 0
         For i = 0 To 7
             If Template.VCC = Pins(i).Name Then AT_PowerOn = 2 ^ i ' Kennzeichnet den Portanschluss des FTInverterd
         Next

@@ -116,19 +116,21 @@ Public Class FT232Select
         AVR_FTDI.Fortschritt.Maximum = 100
         AVR_FTDI.Fortschritt.Value = 2
 
-        ' The adapter is opened by the description it had when selected, since the new one is
-        ' written below.
-        If FT_Device.OpenByDescription(TempDes) <> FTDI.FT_STATUS.FT_OK Then
+        ' The adapter is opened by the serial number it had when selected, since adapters may share
+        ' a description and new strings are written below.
+        If FT_Device.OpenBySerialNumber(TempSer) <> FTDI.FT_STATUS.FT_OK Then
             MsgBox("!!!! Panischer Abbruch !!!!" & vbCrLf & "Der gewählte FT232R kann nicht geöffnet werden !")
             Me.Close()
             Exit Sub
         End If
         FT_Device.GetDeviceType(ftdev)
         If ftdev <> FTDI.FT_DEVICE.FT_DEVICE_232R Then
+            FT_Device.Close()
             MsgBox("!!!! Panischer Abbruch !!!!" & vbCrLf & "Das Device ist kein FT232R !")
             Exit Sub
         End If
         If FT_Device.ReadFT232REEPROM(ft232r_eeprom) <> FTDI.FT_STATUS.FT_OK Then
+            FT_Device.Close()
             MsgBox("!!!! Panischer Abbruch !!!!" & vbCrLf & "Der EEPROM des FT232R ist nicht lesbar !")
             Me.Close()
             Exit Sub
@@ -137,6 +139,7 @@ Public Class FT232Select
         ft232r_eeprom.SerialNumber = FT_Serial_Dev.Text
 
         If FT_Device.WriteFT232REEPROM(ft232r_eeprom) <> FTDI.FT_STATUS.FT_OK Then
+            FT_Device.Close()
             Me.Close()
             MsgBox("!!!! Panischer Abbruch !!!!" & vbCrLf & "Der EEPROM des FT232R ist nicht schreibbar !")
             Me.Close()
@@ -153,6 +156,12 @@ Public Class FT232Select
             Threading.Thread.Sleep(600)
             If AVR_FTDI.Fortschritt.Value < AVR_FTDI.Fortschritt.Maximum - 1 Then AVR_FTDI.Fortschritt.Value = AVR_FTDI.Fortschritt.Value + 1
             AVR_FTDI.Refresh()
+            ' The bar reaches its end after about a minute; an adapter not back by then is lost.
+            If AVR_FTDI.Fortschritt.Value >= AVR_FTDI.Fortschritt.Maximum - 1 Then
+                MsgBox("!!!! Panischer Abbruch !!!!" & vbCrLf & "Der FT232R meldet sich nicht wieder !")
+                Me.Close()
+                Exit Sub
+            End If
         Loop Until (FT_Device.OpenByDescription(FT_Description_Dev.Text) = FTDI.FT_STATUS.FT_OK)
         FT_Device.Close()
         AVR_FTDI.Fortschritt.Value = 0
