@@ -258,16 +258,16 @@ Module ATMEL_ISP
                 FHSPIENMask = &HFF
                 FXSPIENMask = &HFF
                 For i = 0 To 7
-                    AVR.Flag(0 + i) = AT_Get_Name("LBit" & i.ToString)
-                    AVR.Flag(8 + i) = AT_Get_Name("FLowBit" & i.ToString)
-                    AVR.Flag(16 + i) = AT_Get_Name("FHighBit" & i.ToString)
-                    AVR.Flag(24 + i) = AT_Get_Name("FExtBit" & i.ToString)
+                    AVR.Flag(AT_LBit0 + i) = AT_Get_Name("LBit" & i.ToString)
+                    AVR.Flag(AT_FLowBit0 + i) = AT_Get_Name("FLowBit" & i.ToString)
+                    AVR.Flag(AT_FHighBit0 + i) = AT_Get_Name("FHighBit" & i.ToString)
+                    AVR.Flag(AT_FExtBit0 + i) = AT_Get_Name("FExtBit" & i.ToString)
 
                     ' SPIEN's bit is cleared in the mask, so that bit always reads as 0 and shows
                     ' as programmed. SPIEN at FHighBit5 gives &HFF - 32 = &HDF.
-                    If AVR.Flag(8 + i) = "SPIEN" Then FLSPIENMask = FLSPIENMask - (2 ^ i)
-                    If AVR.Flag(16 + i) = "SPIEN" Then FHSPIENMask = FHSPIENMask - (2 ^ i)
-                    If AVR.Flag(24 + i) = "SPIEN" Then FXSPIENMask = FXSPIENMask - (2 ^ i)
+                    If AVR.Flag(AT_FLowBit0 + i) = "SPIEN" Then FLSPIENMask = FLSPIENMask - (2 ^ i)
+                    If AVR.Flag(AT_FHighBit0 + i) = "SPIEN" Then FHSPIENMask = FHSPIENMask - (2 ^ i)
+                    If AVR.Flag(AT_FExtBit0 + i) = "SPIEN" Then FXSPIENMask = FXSPIENMask - (2 ^ i)
                 Next
                 '**************************************************************************
                 AT_Get_All_UFF()
@@ -280,10 +280,10 @@ Module ATMEL_ISP
                 ' The fuse, lock and calibration reads are queued under these conditions and in
                 ' this order. The answers below must be taken with exactly the same conditions and
                 ' order, or each value shifts to the next one.
-                If AVR.Flag(8) <> "" Then AT_Add_Command(AT_Read_Fuse_bits, OutBufferPointer)
-                If AVR.Flag(16) <> "" Then AT_Add_Command(AT_Read_Fuse_High_bits, OutBufferPointer)
-                If AVR.Flag(24) <> "" Then AT_Add_Command(AT_Read_Extended_Fuse_Bits, OutBufferPointer)
-                If AVR.Flag(0) <> "" Then AT_Add_Command(AT_Read_Lock_bits, OutBufferPointer)
+                If AVR.Flag(AT_FLowBit0) <> "" Then AT_Add_Command(AT_Read_Fuse_bits, OutBufferPointer)
+                If AVR.Flag(AT_FHighBit0) <> "" Then AT_Add_Command(AT_Read_Fuse_High_bits, OutBufferPointer)
+                If AVR.Flag(AT_FExtBit0) <> "" Then AT_Add_Command(AT_Read_Extended_Fuse_Bits, OutBufferPointer)
+                If AVR.Flag(AT_LBit0) <> "" Then AT_Add_Command(AT_Read_Lock_bits, OutBufferPointer)
                 If AVR.Calib0 <> "" Then AT_Add_Command(AT_Read_Calibration_Byte_0, OutBufferPointer)
                 If AVR.Calib1 <> "" Then AT_Add_Command(AT_Read_Calibration_Byte_1, OutBufferPointer)
                 If AVR.Calib2 <> "" Then AT_Add_Command(AT_Read_Calibration_Byte_2, OutBufferPointer)
@@ -295,10 +295,10 @@ Module ATMEL_ISP
                 AT_FExtBit_Last = &HFF
                 '*--- Lies Speicher -------------------------------------------------*
                 AT_CommandEx(OutBufferPointer)
-                If AVR.Flag(8) <> "" Then AT_Get_Next_AsFLowByte(InBufferPointer)
-                If AVR.Flag(16) <> "" Then AT_Get_Next_AsFHighByte(InBufferPointer)
-                If AVR.Flag(24) <> "" Then AT_Get_Next_AsFExtByte(InBufferPointer)
-                If AVR.Flag(0) <> "" Then AT_Get_Next_AsLockByte(InBufferPointer)
+                If AVR.Flag(AT_FLowBit0) <> "" Then AT_Get_Next_AsFLowByte(InBufferPointer)
+                If AVR.Flag(AT_FHighBit0) <> "" Then AT_Get_Next_AsFHighByte(InBufferPointer)
+                If AVR.Flag(AT_FExtBit0) <> "" Then AT_Get_Next_AsFExtByte(InBufferPointer)
+                If AVR.Flag(AT_LBit0) <> "" Then AT_Get_Next_AsLockByte(InBufferPointer)
                 If AVR.Calib0 <> "" Then AVR.VolCalib0 = AT_Get_Next_Answer(InBufferPointer)
                 If AVR.Calib1 <> "" Then AVR.VolCalib1 = AT_Get_Next_Answer(InBufferPointer)
                 If AVR.Calib2 <> "" Then AVR.VolCalib2 = AT_Get_Next_Answer(InBufferPointer)
@@ -756,10 +756,10 @@ Module ATMEL_ISP
         OutBufferPointer = 0
         InBufferPointer = 0
         AT_Add_Command(AT_Programming_Enable, OutBufferPointer)
-        If AVR.Flag(8) <> "" Then AT_Add_Command(AT_Read_Fuse_bits, OutBufferPointer)
-        If AVR.Flag(16) <> "" Then AT_Add_Command(AT_Read_Fuse_High_bits, OutBufferPointer)
-        If AVR.Flag(24) <> "" Then AT_Add_Command(AT_Read_Extended_Fuse_Bits, OutBufferPointer)
-        If AVR.Flag(0) <> "" Then AT_Add_Command(AT_Read_Lock_bits, OutBufferPointer)
+        If AVR.Flag(AT_FLowBit0) <> "" Then AT_Add_Command(AT_Read_Fuse_bits, OutBufferPointer)
+        If AVR.Flag(AT_FHighBit0) <> "" Then AT_Add_Command(AT_Read_Fuse_High_bits, OutBufferPointer)
+        If AVR.Flag(AT_FExtBit0) <> "" Then AT_Add_Command(AT_Read_Extended_Fuse_Bits, OutBufferPointer)
+        If AVR.Flag(AT_LBit0) <> "" Then AT_Add_Command(AT_Read_Lock_bits, OutBufferPointer)
         If AVR.Calib0 <> "" Then AT_Add_Command(AT_Read_Calibration_Byte_0, OutBufferPointer)
         If AVR.Calib1 <> "" Then AT_Add_Command(AT_Read_Calibration_Byte_1, OutBufferPointer)
         If AVR.Calib2 <> "" Then AT_Add_Command(AT_Read_Calibration_Byte_2, OutBufferPointer)
@@ -768,10 +768,10 @@ Module ATMEL_ISP
         ' The first answer belongs to Programming_Enable and is skipped so the fuse answers line
         ' up as in AT_OpenDevice.
         AT_Get_Next_Answer(InBufferPointer)
-        If AVR.Flag(8) <> "" Then AT_Get_Next_AsFLowByte(InBufferPointer)
-        If AVR.Flag(16) <> "" Then AT_Get_Next_AsFHighByte(InBufferPointer)
-        If AVR.Flag(24) <> "" Then AT_Get_Next_AsFExtByte(InBufferPointer)
-        If AVR.Flag(0) <> "" Then AT_Get_Next_AsLockByte(InBufferPointer)
+        If AVR.Flag(AT_FLowBit0) <> "" Then AT_Get_Next_AsFLowByte(InBufferPointer)
+        If AVR.Flag(AT_FHighBit0) <> "" Then AT_Get_Next_AsFHighByte(InBufferPointer)
+        If AVR.Flag(AT_FExtBit0) <> "" Then AT_Get_Next_AsFExtByte(InBufferPointer)
+        If AVR.Flag(AT_LBit0) <> "" Then AT_Get_Next_AsLockByte(InBufferPointer)
         If AVR.Calib0 <> "" Then AVR.VolCalib0 = AT_Get_Next_Answer(InBufferPointer)
         If AVR.Calib1 <> "" Then AVR.VolCalib1 = AT_Get_Next_Answer(InBufferPointer)
         If AVR.Calib2 <> "" Then AVR.VolCalib2 = AT_Get_Next_Answer(InBufferPointer)
@@ -1270,355 +1270,355 @@ Module ATMEL_ISP
     End Sub
     Public Sub AT_Read2FuseMap()
         ' Only bits named in the device file are shown, with the name as text.
-        If AVR.Flag(0) = "" Then
+        If AVR.Flag(AT_LBit0) = "" Then
             FuseMap.LBit0.Visible = False
         Else
             FuseMap.LBit0.Visible = True
-            FuseMap.LBit0.Text = AVR.Flag(0)
+            FuseMap.LBit0.Text = AVR.Flag(AT_LBit0)
         End If
-        If AVR.Flag(1) = "" Then
+        If AVR.Flag(AT_LBit1) = "" Then
             FuseMap.LBit1.Visible = False
         Else
             FuseMap.LBit1.Visible = True
-            FuseMap.LBit1.Text = AVR.Flag(1)
+            FuseMap.LBit1.Text = AVR.Flag(AT_LBit1)
         End If
-        If AVR.Flag(2) = "" Then
+        If AVR.Flag(AT_LBit2) = "" Then
             FuseMap.LBit2.Visible = False
         Else
             FuseMap.LBit2.Visible = True
-            FuseMap.LBit2.Text = AVR.Flag(2)
+            FuseMap.LBit2.Text = AVR.Flag(AT_LBit2)
         End If
-        If AVR.Flag(3) = "" Then
+        If AVR.Flag(AT_LBit3) = "" Then
             FuseMap.LBit3.Visible = False
         Else
             FuseMap.LBit3.Visible = True
-            FuseMap.LBit3.Text = AVR.Flag(3)
+            FuseMap.LBit3.Text = AVR.Flag(AT_LBit3)
         End If
-        If AVR.Flag(4) = "" Then
+        If AVR.Flag(AT_LBit4) = "" Then
             FuseMap.LBit4.Visible = False
         Else
             FuseMap.LBit4.Visible = True
-            FuseMap.LBit4.Text = AVR.Flag(4)
+            FuseMap.LBit4.Text = AVR.Flag(AT_LBit4)
         End If
-        If AVR.Flag(5) = "" Then
+        If AVR.Flag(AT_LBit5) = "" Then
             FuseMap.LBit5.Visible = False
         Else
             FuseMap.LBit5.Visible = True
-            FuseMap.LBit5.Text = AVR.Flag(5)
+            FuseMap.LBit5.Text = AVR.Flag(AT_LBit5)
         End If
-        If AVR.Flag(6) = "" Then
+        If AVR.Flag(AT_LBit6) = "" Then
             FuseMap.LBit6.Visible = False
         Else
             FuseMap.LBit6.Visible = True
-            FuseMap.LBit6.Text = AVR.Flag(6)
+            FuseMap.LBit6.Text = AVR.Flag(AT_LBit6)
         End If
-        If AVR.Flag(7) = "" Then
+        If AVR.Flag(AT_LBit7) = "" Then
             FuseMap.LBit7.Visible = False
         Else
             FuseMap.LBit7.Visible = True
-            FuseMap.LBit7.Text = AVR.Flag(7)
+            FuseMap.LBit7.Text = AVR.Flag(AT_LBit7)
         End If
         ' SPIEN and RSTDISBL boxes are disabled, so they cannot be changed from the dialog.
-        If (AVR.Flag(0) = "SPIEN") Or (AVR.Flag(0) = "RSTDISBL") Then
+        If (AVR.Flag(AT_LBit0) = "SPIEN") Or (AVR.Flag(AT_LBit0) = "RSTDISBL") Then
             FuseMap.LBit0.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.LBit0.Enabled = True
         End If
-        If (AVR.Flag(1) = "SPIEN") Or (AVR.Flag(1) = "RSTDISBL") Then
+        If (AVR.Flag(AT_LBit1) = "SPIEN") Or (AVR.Flag(AT_LBit1) = "RSTDISBL") Then
             FuseMap.LBit1.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.LBit1.Enabled = True
         End If
-        If (AVR.Flag(2) = "SPIEN") Or (AVR.Flag(2) = "RSTDISBL") Then
+        If (AVR.Flag(AT_LBit2) = "SPIEN") Or (AVR.Flag(AT_LBit2) = "RSTDISBL") Then
             FuseMap.LBit2.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.LBit2.Enabled = True
         End If
-        If (AVR.Flag(3) = "SPIEN") Or (AVR.Flag(3) = "RSTDISBL") Then
+        If (AVR.Flag(AT_LBit3) = "SPIEN") Or (AVR.Flag(AT_LBit3) = "RSTDISBL") Then
             FuseMap.LBit3.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.LBit3.Enabled = True
         End If
-        If (AVR.Flag(4) = "SPIEN") Or (AVR.Flag(4) = "RSTDISBL") Then
+        If (AVR.Flag(AT_LBit4) = "SPIEN") Or (AVR.Flag(AT_LBit4) = "RSTDISBL") Then
             FuseMap.LBit4.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.LBit4.Enabled = True
         End If
-        If (AVR.Flag(5) = "SPIEN") Or (AVR.Flag(5) = "RSTDISBL") Then
+        If (AVR.Flag(AT_LBit5) = "SPIEN") Or (AVR.Flag(AT_LBit5) = "RSTDISBL") Then
             FuseMap.LBit5.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.LBit5.Enabled = True
         End If
-        If (AVR.Flag(6) = "SPIEN") Or (AVR.Flag(6) = "RSTDISBL") Then
+        If (AVR.Flag(AT_LBit6) = "SPIEN") Or (AVR.Flag(AT_LBit6) = "RSTDISBL") Then
             FuseMap.LBit6.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.LBit6.Enabled = True
         End If
-        If (AVR.Flag(7) = "SPIEN") Or (AVR.Flag(7) = "RSTDISBL") Then
+        If (AVR.Flag(AT_LBit7) = "SPIEN") Or (AVR.Flag(AT_LBit7) = "RSTDISBL") Then
             FuseMap.LBit7.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.LBit7.Enabled = True
         End If
-        If AVR.Flag(8) = "" Then
+        If AVR.Flag(AT_FLowBit0) = "" Then
             FuseMap.FLowBit0.Visible = False
         Else
             FuseMap.FLowBit0.Visible = True
-            FuseMap.FLowBit0.Text = AVR.Flag(8)
+            FuseMap.FLowBit0.Text = AVR.Flag(AT_FLowBit0)
         End If
-        If AVR.Flag(9) = "" Then
+        If AVR.Flag(AT_FLowBit1) = "" Then
             FuseMap.FLowBit1.Visible = False
         Else
             FuseMap.FLowBit1.Visible = True
-            FuseMap.FLowBit1.Text = AVR.Flag(9)
+            FuseMap.FLowBit1.Text = AVR.Flag(AT_FLowBit1)
         End If
-        If AVR.Flag(10) = "" Then
+        If AVR.Flag(AT_FLowBit2) = "" Then
             FuseMap.FLowBit2.Visible = False
         Else
             FuseMap.FLowBit2.Visible = True
-            FuseMap.FLowBit2.Text = AVR.Flag(10)
+            FuseMap.FLowBit2.Text = AVR.Flag(AT_FLowBit2)
         End If
-        If AVR.Flag(11) = "" Then
+        If AVR.Flag(AT_FLowBit3) = "" Then
             FuseMap.FLowBit3.Visible = False
         Else
             FuseMap.FLowBit3.Visible = True
-            FuseMap.FLowBit3.Text = AVR.Flag(11)
+            FuseMap.FLowBit3.Text = AVR.Flag(AT_FLowBit3)
         End If
-        If AVR.Flag(12) = "" Then
+        If AVR.Flag(AT_FLowBit4) = "" Then
             FuseMap.FLowBit4.Visible = False
         Else
             FuseMap.FLowBit4.Visible = True
-            FuseMap.FLowBit4.Text = AVR.Flag(12)
+            FuseMap.FLowBit4.Text = AVR.Flag(AT_FLowBit4)
         End If
-        If AVR.Flag(13) = "" Then
+        If AVR.Flag(AT_FLowBit5) = "" Then
             FuseMap.FLowBit5.Visible = False
         Else
             FuseMap.FLowBit5.Visible = True
-            FuseMap.FLowBit5.Text = AVR.Flag(13)
+            FuseMap.FLowBit5.Text = AVR.Flag(AT_FLowBit5)
         End If
-        If AVR.Flag(14) = "" Then
+        If AVR.Flag(AT_FLowBit6) = "" Then
             FuseMap.FLowBit6.Visible = False
         Else
             FuseMap.FLowBit6.Visible = True
-            FuseMap.FLowBit6.Text = AVR.Flag(14)
+            FuseMap.FLowBit6.Text = AVR.Flag(AT_FLowBit6)
         End If
-        If AVR.Flag(15) = "" Then
+        If AVR.Flag(AT_FLowBit7) = "" Then
             FuseMap.FLowBit7.Visible = False
         Else
             FuseMap.FLowBit7.Visible = True
-            FuseMap.FLowBit7.Text = AVR.Flag(15)
+            FuseMap.FLowBit7.Text = AVR.Flag(AT_FLowBit7)
         End If
-        If (AVR.Flag(8) = "SPIEN") Or (AVR.Flag(8) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FLowBit0) = "SPIEN") Or (AVR.Flag(AT_FLowBit0) = "RSTDISBL") Then
             FuseMap.FLowBit0.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FLowBit0.Enabled = True
         End If
-        If (AVR.Flag(9) = "SPIEN") Or (AVR.Flag(9) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FLowBit1) = "SPIEN") Or (AVR.Flag(AT_FLowBit1) = "RSTDISBL") Then
             FuseMap.FLowBit1.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FLowBit1.Enabled = True
         End If
-        If (AVR.Flag(10) = "SPIEN") Or (AVR.Flag(10) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FLowBit2) = "SPIEN") Or (AVR.Flag(AT_FLowBit2) = "RSTDISBL") Then
             FuseMap.FLowBit2.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FLowBit2.Enabled = True
         End If
-        If (AVR.Flag(11) = "SPIEN") Or (AVR.Flag(11) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FLowBit3) = "SPIEN") Or (AVR.Flag(AT_FLowBit3) = "RSTDISBL") Then
             FuseMap.FLowBit3.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FLowBit3.Enabled = True
         End If
-        If (AVR.Flag(12) = "SPIEN") Or (AVR.Flag(12) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FLowBit4) = "SPIEN") Or (AVR.Flag(AT_FLowBit4) = "RSTDISBL") Then
             FuseMap.FLowBit4.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FLowBit4.Enabled = True
         End If
-        If (AVR.Flag(13) = "SPIEN") Or (AVR.Flag(13) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FLowBit5) = "SPIEN") Or (AVR.Flag(AT_FLowBit5) = "RSTDISBL") Then
             FuseMap.FLowBit5.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FLowBit5.Enabled = True
         End If
-        If (AVR.Flag(14) = "SPIEN") Or (AVR.Flag(14) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FLowBit6) = "SPIEN") Or (AVR.Flag(AT_FLowBit6) = "RSTDISBL") Then
             FuseMap.FLowBit6.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierunge
         Else
             FuseMap.FLowBit6.Enabled = True
         End If
-        If (AVR.Flag(15) = "SPIEN") Or (AVR.Flag(15) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FLowBit7) = "SPIEN") Or (AVR.Flag(AT_FLowBit7) = "RSTDISBL") Then
             FuseMap.FLowBit7.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FLowBit7.Enabled = True
         End If
-        If AVR.Flag(16) = "" Then
+        If AVR.Flag(AT_FHighBit0) = "" Then
             FuseMap.FHighBit0.Visible = False
         Else
             FuseMap.FHighBit0.Visible = True
-            FuseMap.FHighBit0.Text = AVR.Flag(16)
+            FuseMap.FHighBit0.Text = AVR.Flag(AT_FHighBit0)
         End If
-        If AVR.Flag(17) = "" Then
+        If AVR.Flag(AT_FHighBit1) = "" Then
             FuseMap.FHighBit1.Visible = False
         Else
             FuseMap.FHighBit1.Visible = True
-            FuseMap.FHighBit1.Text = AVR.Flag(17)
+            FuseMap.FHighBit1.Text = AVR.Flag(AT_FHighBit1)
         End If
-        If AVR.Flag(18) = "" Then
+        If AVR.Flag(AT_FHighBit2) = "" Then
             FuseMap.FHighBit2.Visible = False
         Else
             FuseMap.FHighBit2.Visible = True
-            FuseMap.FHighBit2.Text = AVR.Flag(18)
+            FuseMap.FHighBit2.Text = AVR.Flag(AT_FHighBit2)
         End If
-        If AVR.Flag(19) = "" Then
+        If AVR.Flag(AT_FHighBit3) = "" Then
             FuseMap.FHighBit3.Visible = False
         Else
             FuseMap.FHighBit3.Visible = True
-            FuseMap.FHighBit3.Text = AVR.Flag(19)
+            FuseMap.FHighBit3.Text = AVR.Flag(AT_FHighBit3)
         End If
-        If AVR.Flag(20) = "" Then
+        If AVR.Flag(AT_FHighBit4) = "" Then
             FuseMap.FHighBit4.Visible = False
         Else
             FuseMap.FHighBit4.Visible = True
-            FuseMap.FHighBit4.Text = AVR.Flag(20)
+            FuseMap.FHighBit4.Text = AVR.Flag(AT_FHighBit4)
         End If
-        If AVR.Flag(21) = "" Then
+        If AVR.Flag(AT_FHighBit5) = "" Then
             FuseMap.FHighBit5.Visible = False
         Else
             FuseMap.FHighBit5.Visible = True
-            FuseMap.FHighBit5.Text = AVR.Flag(21)
+            FuseMap.FHighBit5.Text = AVR.Flag(AT_FHighBit5)
         End If
-        If AVR.Flag(22) = "" Then
+        If AVR.Flag(AT_FHighBit6) = "" Then
             FuseMap.FHighBit6.Visible = False
         Else
             FuseMap.FHighBit6.Visible = True
-            FuseMap.FHighBit6.Text = AVR.Flag(22)
+            FuseMap.FHighBit6.Text = AVR.Flag(AT_FHighBit6)
         End If
-        If AVR.Flag(23) = "" Then
+        If AVR.Flag(AT_FHighBit7) = "" Then
             FuseMap.FHighBit7.Visible = False
         Else
             FuseMap.FHighBit7.Visible = True
-            FuseMap.FHighBit7.Text = AVR.Flag(23)
+            FuseMap.FHighBit7.Text = AVR.Flag(AT_FHighBit7)
         End If
-        If (AVR.Flag(16) = "SPIEN") Or (AVR.Flag(16) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FHighBit0) = "SPIEN") Or (AVR.Flag(AT_FHighBit0) = "RSTDISBL") Then
             FuseMap.FHighBit0.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FHighBit0.Enabled = True
         End If
-        If (AVR.Flag(17) = "SPIEN") Or (AVR.Flag(17) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FHighBit1) = "SPIEN") Or (AVR.Flag(AT_FHighBit1) = "RSTDISBL") Then
             FuseMap.FHighBit1.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FHighBit1.Enabled = True
         End If
-        If (AVR.Flag(18) = "SPIEN") Or (AVR.Flag(18) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FHighBit2) = "SPIEN") Or (AVR.Flag(AT_FHighBit2) = "RSTDISBL") Then
             FuseMap.FHighBit2.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FHighBit2.Enabled = True
         End If
-        If (AVR.Flag(19) = "SPIEN") Or (AVR.Flag(19) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FHighBit3) = "SPIEN") Or (AVR.Flag(AT_FHighBit3) = "RSTDISBL") Then
             FuseMap.FHighBit3.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FHighBit3.Enabled = True
         End If
-        If (AVR.Flag(20) = "SPIEN") Or (AVR.Flag(20) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FHighBit4) = "SPIEN") Or (AVR.Flag(AT_FHighBit4) = "RSTDISBL") Then
             FuseMap.FHighBit4.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FHighBit4.Enabled = True
         End If
-        If (AVR.Flag(21) = "SPIEN") Or (AVR.Flag(21) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FHighBit5) = "SPIEN") Or (AVR.Flag(AT_FHighBit5) = "RSTDISBL") Then
             FuseMap.FHighBit5.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FHighBit5.Enabled = True
         End If
-        If (AVR.Flag(22) = "SPIEN") Or (AVR.Flag(22) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FHighBit6) = "SPIEN") Or (AVR.Flag(AT_FHighBit6) = "RSTDISBL") Then
             FuseMap.FHighBit6.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierunge
         Else
             FuseMap.FHighBit6.Enabled = True
         End If
-        If (AVR.Flag(23) = "SPIEN") Or (AVR.Flag(23) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FHighBit7) = "SPIEN") Or (AVR.Flag(AT_FHighBit7) = "RSTDISBL") Then
             FuseMap.FHighBit7.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FHighBit7.Enabled = True
         End If
-        If AVR.Flag(24) = "" Then
+        If AVR.Flag(AT_FExtBit0) = "" Then
             FuseMap.FExtBit0.Visible = False
         Else
             FuseMap.FExtBit0.Visible = True
-            FuseMap.FExtBit0.Text = AVR.Flag(24)
+            FuseMap.FExtBit0.Text = AVR.Flag(AT_FExtBit0)
         End If
-        If AVR.Flag(25) = "" Then
+        If AVR.Flag(AT_FExtBit1) = "" Then
             FuseMap.FExtBit1.Visible = False
         Else
             FuseMap.FExtBit1.Visible = True
-            FuseMap.FExtBit1.Text = AVR.Flag(25)
+            FuseMap.FExtBit1.Text = AVR.Flag(AT_FExtBit1)
         End If
-        If AVR.Flag(26) = "" Then
+        If AVR.Flag(AT_FExtBit2) = "" Then
             FuseMap.FExtBit2.Visible = False
         Else
             FuseMap.FExtBit2.Visible = True
-            FuseMap.FExtBit2.Text = AVR.Flag(26)
+            FuseMap.FExtBit2.Text = AVR.Flag(AT_FExtBit2)
         End If
-        If AVR.Flag(27) = "" Then
+        If AVR.Flag(AT_FExtBit3) = "" Then
             FuseMap.FExtBit3.Visible = False
         Else
             FuseMap.FExtBit3.Visible = True
-            FuseMap.FExtBit3.Text = AVR.Flag(27)
+            FuseMap.FExtBit3.Text = AVR.Flag(AT_FExtBit3)
         End If
-        If AVR.Flag(28) = "" Then
+        If AVR.Flag(AT_FExtBit4) = "" Then
             FuseMap.FExtBit4.Visible = False
         Else
             FuseMap.FExtBit4.Visible = True
-            FuseMap.FExtBit4.Text = AVR.Flag(28)
+            FuseMap.FExtBit4.Text = AVR.Flag(AT_FExtBit4)
         End If
-        If AVR.Flag(29) = "" Then
+        If AVR.Flag(AT_FExtBit5) = "" Then
             FuseMap.FExtBit5.Visible = False
         Else
             FuseMap.FExtBit5.Visible = True
-            FuseMap.FExtBit5.Text = AVR.Flag(29)
+            FuseMap.FExtBit5.Text = AVR.Flag(AT_FExtBit5)
         End If
-        If AVR.Flag(30) = "" Then
+        If AVR.Flag(AT_FExtBit6) = "" Then
             FuseMap.FExtBit6.Visible = False
         Else
             FuseMap.FExtBit6.Visible = True
-            FuseMap.FExtBit6.Text = AVR.Flag(30)
+            FuseMap.FExtBit6.Text = AVR.Flag(AT_FExtBit6)
         End If
-        If AVR.Flag(31) = "" Then
+        If AVR.Flag(AT_FExtBit7) = "" Then
             FuseMap.FExtBit7.Visible = False
         Else
             FuseMap.FExtBit7.Visible = True
-            FuseMap.FExtBit7.Text = AVR.Flag(31)
+            FuseMap.FExtBit7.Text = AVR.Flag(AT_FExtBit7)
         End If
-        If (AVR.Flag(24) = "SPIEN") Or (AVR.Flag(24) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FExtBit0) = "SPIEN") Or (AVR.Flag(AT_FExtBit0) = "RSTDISBL") Then
             FuseMap.FExtBit0.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FExtBit0.Enabled = True
         End If
-        If (AVR.Flag(25) = "SPIEN") Or (AVR.Flag(25) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FExtBit1) = "SPIEN") Or (AVR.Flag(AT_FExtBit1) = "RSTDISBL") Then
             FuseMap.FExtBit1.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FExtBit1.Enabled = True
         End If
-        If (AVR.Flag(26) = "SPIEN") Or (AVR.Flag(26) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FExtBit2) = "SPIEN") Or (AVR.Flag(AT_FExtBit2) = "RSTDISBL") Then
             FuseMap.FExtBit2.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FExtBit2.Enabled = True
         End If
-        If (AVR.Flag(27) = "SPIEN") Or (AVR.Flag(27) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FExtBit3) = "SPIEN") Or (AVR.Flag(AT_FExtBit3) = "RSTDISBL") Then
             FuseMap.FExtBit3.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FExtBit3.Enabled = True
         End If
-        If (AVR.Flag(28) = "SPIEN") Or (AVR.Flag(28) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FExtBit4) = "SPIEN") Or (AVR.Flag(AT_FExtBit4) = "RSTDISBL") Then
             FuseMap.FExtBit4.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FExtBit4.Enabled = True
         End If
-        If (AVR.Flag(29) = "SPIEN") Or (AVR.Flag(29) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FExtBit5) = "SPIEN") Or (AVR.Flag(AT_FExtBit5) = "RSTDISBL") Then
             FuseMap.FExtBit5.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FExtBit5.Enabled = True
         End If
-        If (AVR.Flag(30) = "SPIEN") Or (AVR.Flag(30) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FExtBit6) = "SPIEN") Or (AVR.Flag(AT_FExtBit6) = "RSTDISBL") Then
             FuseMap.FExtBit6.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FExtBit6.Enabled = True
         End If
-        If (AVR.Flag(31) = "SPIEN") Or (AVR.Flag(31) = "RSTDISBL") Then
+        If (AVR.Flag(AT_FExtBit7) = "SPIEN") Or (AVR.Flag(AT_FExtBit7) = "RSTDISBL") Then
             FuseMap.FExtBit7.Enabled = False 'Sicherheitsblock für SPIEN-Fehlprogrammierung
         Else
             FuseMap.FExtBit7.Enabled = True

@@ -35,7 +35,7 @@ Public Class AVR_FTDI
 
         If FT_Description = "" Then
         Else
-            FT_Device.InTransferSize(&HFFFFUI)
+            FT_Device.InTransferSize(FT_USBBuffer)
             FT_Device.SetBaudRate(FT_SecBaudRate)
             AT_AllOff()
             AVR_open.Visible = True
@@ -143,7 +143,7 @@ Public Class AVR_FTDI
                 Exit Sub
             End If
 
-            FT_Device.InTransferSize(&HFFFFUI)
+            FT_Device.InTransferSize(FT_USBBuffer)
             FT_Device.SetBaudRate(FT_BaudRate)
             InfoBox.AppendText("Connect OK !" + ControlChars.CrLf)
             Refresh()
@@ -263,7 +263,7 @@ Public Class AVR_FTDI
             If FT232Select.Texit Then Exit Sub
             FT232R.Aktivate_Template(FT232R.TplEntry)
 
-            FT_Device.InTransferSize(&HFFFFUI)
+            FT_Device.InTransferSize(FT_USBBuffer)
             FT_Device.SetBaudRate(FT_SecBaudRate)
             InfoBox.AppendText("Connect OK !" + ControlChars.CrLf)
             Refresh()
@@ -303,7 +303,7 @@ Public Class AVR_FTDI
                 Exit Sub
             End If
 
-            FT_Device.InTransferSize(&HFFFFUI)
+            FT_Device.InTransferSize(FT_USBBuffer)
             ' Here the first contact with the target runs at 1984 baud, while the .fuses path
             ' above uses FT_SecBaudRate.
             FT_Device.SetBaudRate(1984UI)
@@ -471,7 +471,7 @@ Public Class AVR_FTDI
     End Sub
 
     Private Sub AVR_open_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AVR_open.Click
-        FT_Device.InTransferSize(&HFFFFUI)
+        FT_Device.InTransferSize(FT_USBBuffer)
         FT_Device.SetBaudRate(FT_SecBaudRate)
 
         If Not AT_OpenDevice() Then
