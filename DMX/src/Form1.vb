@@ -15,7 +15,7 @@ Public Class Form1
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim DeviceCount As UInteger
-        Dim DeviceDescription As Long
+        Dim DeviceIndex As Long
 
         CB_Devices.Items.Clear()
 
@@ -26,8 +26,8 @@ Public Class Form1
 
         DMX_FTDI.GetDeviceList(FTDeviceList)
 
-        For DeviceDescription = 0 To DeviceCount - 1
-            If FTDeviceList(DeviceDescription).Type = FTD2XX_NET.FTDI.FT_DEVICE.FT_DEVICE_232R Then CB_Devices.Items.Add("Dev " + DeviceDescription.ToString + ": " + FTDeviceList(DeviceDescription).Description)
+        For DeviceIndex = 0 To DeviceCount - 1
+            If FTDeviceList(DeviceIndex).Type = FTD2XX_NET.FTDI.FT_DEVICE.FT_DEVICE_232R Then CB_Devices.Items.Add("Dev " + DeviceIndex.ToString + ": " + FTDeviceList(DeviceIndex).Description)
         Next
 
         If (CB_Devices.Items.Count > 0) Then

@@ -344,7 +344,7 @@ Module ATMEL_ISP
         ' Writes takes at most 4096 entries plus the end marker, and Comp takes 4096 read-back
         ' offsets.
         Dim Writes(4096) As Integer
-        Dim pointer, dataread, BaudRate, WriteBaudRate, write, N1, i, Row, Col, NumOfWrites As Integer
+        Dim pointer, dataread, BlankPageSum, WriteBaudRate, write, N1, i, Row, Col, NumOfWrites As Integer
         Dim Comp(4095) As Integer
         Dim OutBufferPointer, InBufferPointer As UInt16
         pointer = 0
@@ -363,10 +363,10 @@ Module ATMEL_ISP
             ' The page write rate scales with the page size. FLASHblock 64 gives 1778 * 64 * 3 / 2
             ' = 170688, before the cap below.
             WriteBaudRate = (AT_4500microSecConst * AVR.FLASHblock * 3) / 2
-            ' BaudRate here holds the sum of an all-blank page, 65535 * FLASHblock. No word
+            ' BlankPageSum holds the sum of an all-blank page, 65535 * FLASHblock. No word
             ' exceeds 65535, so the sum matches only when every word is blank; FLASHblock 32 gives
             ' 2097120.
-            BaudRate = FT_USBBuffer * AVR.FLASHblock
+            BlankPageSum = FT_USBBuffer * AVR.FLASHblock
             For i = 0 To AVR.FLASH - 1 Step AVR.FLASHblock
                 ' dataread is only a sum here; it is reset further down and then counts
                 ' read-backs.
@@ -374,7 +374,7 @@ Module ATMEL_ISP
                 For Col = 0 To AVR.FLASHblock - 1
                     dataread = dataread + Daten(i + Col)
                 Next
-                If dataread <> BaudRate Then
+                If dataread <> BlankPageSum Then
                     Writes(pointer) = i
                     pointer = pointer + 1
                 End If
@@ -592,7 +592,7 @@ Module ATMEL_ISP
     '*-- write EEProm -------------------------------------------------------------*
     Public Function AT_WriteEEPROM(ByRef Daten As Array) As Boolean
         Dim Writes(4096) As Integer
-        Dim pointer, dataread, BaudRate, WriteBaudRate, write, N1, i, Row, Col As Integer
+        Dim pointer, dataread, BlankPageSum, WriteBaudRate, write, N1, i, Row, Col As Integer
         Dim Comp(4095) As Integer
         Dim OutBufferPointer, InBufferPointer As UInt16
         pointer = 0
@@ -610,15 +610,15 @@ Module ATMEL_ISP
             ' Page writes scale the rate by the page size. Byte mode uses AT_4500microSecConst as
             ' it is.
             WriteBaudRate = AT_4500microSecConst * AVR.EEPROMblock
-            ' BaudRate holds the sum of an all-blank page, 255 * EEPROMblock; EEPROMblock 4 gives
+            ' BlankPageSum holds the sum of an all-blank page, 255 * EEPROMblock; EEPROMblock 4 gives
             ' 1020.
-            BaudRate = 255 * AVR.EEPROMblock
+            BlankPageSum = 255 * AVR.EEPROMblock
             For i = 0 To AVR.EEPROM - 1 Step AVR.EEPROMblock
                 dataread = 0
                 For Col = 0 To AVR.EEPROMblock - 1
                     dataread = dataread + Daten(i + Col)
                 Next
-                If dataread <> BaudRate Then
+                If dataread <> BlankPageSum Then
                     Writes(pointer) = i
                     pointer = pointer + 1
                 End If
@@ -1067,201 +1067,201 @@ Module ATMEL_ISP
         Next
     End Sub
     Public Sub AT_SetFuseChecks(ByVal LB As Byte, ByVal FL As Byte, ByVal FH As Byte, ByVal FX As Byte)
-        Dim OnChange As Boolean
+        Dim Programmed As Boolean
         ' AT_CheckChangeStop is True only while this method sets the boxes.
         AT_CheckChangeStop = True
         ' A box is checked when its bit is 0. FL &HE1 checks FLowBit1 to FLowBit4 only.
-        OnChange = ((LB And (2 ^ 0)) = 0)
-        If OnChange Then
+        Programmed = ((LB And (2 ^ 0)) = 0)
+        If Programmed Then
             FuseMap.LBit0.Checked = True
         Else
             FuseMap.LBit0.Checked = False
         End If
-        OnChange = ((LB And (2 ^ 1)) = 0)
-        If OnChange Then
+        Programmed = ((LB And (2 ^ 1)) = 0)
+        If Programmed Then
             FuseMap.LBit1.Checked = True
         Else
             FuseMap.LBit1.Checked = False
         End If
-        OnChange = ((LB And (2 ^ 2)) = 0)
-        If OnChange Then
+        Programmed = ((LB And (2 ^ 2)) = 0)
+        If Programmed Then
             FuseMap.LBit2.Checked = True
         Else
             FuseMap.LBit2.Checked = False
         End If
-        OnChange = ((LB And (2 ^ 3)) = 0)
-        If OnChange Then
+        Programmed = ((LB And (2 ^ 3)) = 0)
+        If Programmed Then
             FuseMap.LBit3.Checked = True
         Else
             FuseMap.LBit3.Checked = False
         End If
-        OnChange = ((LB And (2 ^ 4)) = 0)
-        If OnChange Then
+        Programmed = ((LB And (2 ^ 4)) = 0)
+        If Programmed Then
             FuseMap.LBit4.Checked = True
         Else
             FuseMap.LBit4.Checked = False
         End If
-        OnChange = ((LB And (2 ^ 5)) = 0)
-        If OnChange Then
+        Programmed = ((LB And (2 ^ 5)) = 0)
+        If Programmed Then
             FuseMap.LBit5.Checked = True
         Else
             FuseMap.LBit5.Checked = False
         End If
-        OnChange = ((LB And (2 ^ 6)) = 0)
-        If OnChange Then
+        Programmed = ((LB And (2 ^ 6)) = 0)
+        If Programmed Then
             FuseMap.LBit6.Checked = True
         Else
             FuseMap.LBit6.Checked = False
         End If
-        OnChange = ((LB And (2 ^ 7)) = 0)
-        If OnChange Then
+        Programmed = ((LB And (2 ^ 7)) = 0)
+        If Programmed Then
             FuseMap.LBit7.Checked = True
         Else
             FuseMap.LBit7.Checked = False
         End If
         '**********************************************************************************
-        OnChange = ((FL And (2 ^ 0)) = 0)
-        If OnChange Then
+        Programmed = ((FL And (2 ^ 0)) = 0)
+        If Programmed Then
             FuseMap.FLowBit0.Checked = True
         Else
             FuseMap.FLowBit0.Checked = False
         End If
-        OnChange = ((FL And (2 ^ 1)) = 0)
-        If OnChange Then
+        Programmed = ((FL And (2 ^ 1)) = 0)
+        If Programmed Then
             FuseMap.FLowBit1.Checked = True
         Else
             FuseMap.FLowBit1.Checked = False
         End If
-        OnChange = ((FL And (2 ^ 2)) = 0)
-        If OnChange Then
+        Programmed = ((FL And (2 ^ 2)) = 0)
+        If Programmed Then
             FuseMap.FLowBit2.Checked = True
         Else
             FuseMap.FLowBit2.Checked = False
         End If
-        OnChange = ((FL And (2 ^ 3)) = 0)
-        If OnChange Then
+        Programmed = ((FL And (2 ^ 3)) = 0)
+        If Programmed Then
             FuseMap.FLowBit3.Checked = True
         Else
             FuseMap.FLowBit3.Checked = False
         End If
-        OnChange = ((FL And (2 ^ 4)) = 0)
-        If OnChange Then
+        Programmed = ((FL And (2 ^ 4)) = 0)
+        If Programmed Then
             FuseMap.FLowBit4.Checked = True
         Else
             FuseMap.FLowBit4.Checked = False
         End If
-        OnChange = ((FL And (2 ^ 5)) = 0)
-        If OnChange Then
+        Programmed = ((FL And (2 ^ 5)) = 0)
+        If Programmed Then
             FuseMap.FLowBit5.Checked = True
         Else
             FuseMap.FLowBit5.Checked = False
         End If
-        OnChange = ((FL And (2 ^ 6)) = 0)
-        If OnChange Then
+        Programmed = ((FL And (2 ^ 6)) = 0)
+        If Programmed Then
             FuseMap.FLowBit6.Checked = True
         Else
             FuseMap.FLowBit6.Checked = False
         End If
-        OnChange = ((FL And (2 ^ 7)) = 0)
-        If OnChange Then
+        Programmed = ((FL And (2 ^ 7)) = 0)
+        If Programmed Then
             FuseMap.FLowBit7.Checked = True
         Else
             FuseMap.FLowBit7.Checked = False
         End If
         '**********************************************************************************
-        OnChange = ((FH And (2 ^ 0)) = 0)
-        If OnChange Then
+        Programmed = ((FH And (2 ^ 0)) = 0)
+        If Programmed Then
             FuseMap.FHighBit0.Checked = True
         Else
             FuseMap.FHighBit0.Checked = False
         End If
-        OnChange = ((FH And (2 ^ 1)) = 0)
-        If OnChange Then
+        Programmed = ((FH And (2 ^ 1)) = 0)
+        If Programmed Then
             FuseMap.FHighBit1.Checked = True
         Else
             FuseMap.FHighBit1.Checked = False
         End If
-        OnChange = ((FH And (2 ^ 2)) = 0)
-        If OnChange Then
+        Programmed = ((FH And (2 ^ 2)) = 0)
+        If Programmed Then
             FuseMap.FHighBit2.Checked = True
         Else
             FuseMap.FHighBit2.Checked = False
         End If
-        OnChange = ((FH And (2 ^ 3)) = 0)
-        If OnChange Then
+        Programmed = ((FH And (2 ^ 3)) = 0)
+        If Programmed Then
             FuseMap.FHighBit3.Checked = True
         Else
             FuseMap.FHighBit3.Checked = False
         End If
-        OnChange = ((FH And (2 ^ 4)) = 0)
-        If OnChange Then
+        Programmed = ((FH And (2 ^ 4)) = 0)
+        If Programmed Then
             FuseMap.FHighBit4.Checked = True
         Else
             FuseMap.FHighBit4.Checked = False
         End If
-        OnChange = ((FH And (2 ^ 5)) = 0)
-        If OnChange Then
+        Programmed = ((FH And (2 ^ 5)) = 0)
+        If Programmed Then
             FuseMap.FHighBit5.Checked = True
         Else
             FuseMap.FHighBit5.Checked = False
         End If
-        OnChange = ((FH And (2 ^ 6)) = 0)
-        If OnChange Then
+        Programmed = ((FH And (2 ^ 6)) = 0)
+        If Programmed Then
             FuseMap.FHighBit6.Checked = True
         Else
             FuseMap.FHighBit6.Checked = False
         End If
-        OnChange = ((FH And (2 ^ 7)) = 0)
-        If OnChange Then
+        Programmed = ((FH And (2 ^ 7)) = 0)
+        If Programmed Then
             FuseMap.FHighBit7.Checked = True
         Else
             FuseMap.FHighBit7.Checked = False
         End If
         '**********************************************************************************
-        OnChange = ((FX And (2 ^ 0)) = 0)
-        If OnChange Then
+        Programmed = ((FX And (2 ^ 0)) = 0)
+        If Programmed Then
             FuseMap.FExtBit0.Checked = True
         Else
             FuseMap.FExtBit0.Checked = False
         End If
-        OnChange = ((FX And (2 ^ 1)) = 0)
-        If OnChange Then
+        Programmed = ((FX And (2 ^ 1)) = 0)
+        If Programmed Then
             FuseMap.FExtBit1.Checked = True
         Else
             FuseMap.FExtBit1.Checked = False
         End If
-        OnChange = ((FX And (2 ^ 2)) = 0)
-        If OnChange Then
+        Programmed = ((FX And (2 ^ 2)) = 0)
+        If Programmed Then
             FuseMap.FExtBit2.Checked = True
         Else
             FuseMap.FExtBit2.Checked = False
         End If
-        OnChange = ((FX And (2 ^ 3)) = 0)
-        If OnChange Then
+        Programmed = ((FX And (2 ^ 3)) = 0)
+        If Programmed Then
             FuseMap.FExtBit3.Checked = True
         Else
             FuseMap.FExtBit3.Checked = False
         End If
-        OnChange = ((FX And (2 ^ 4)) = 0)
-        If OnChange Then
+        Programmed = ((FX And (2 ^ 4)) = 0)
+        If Programmed Then
             FuseMap.FExtBit4.Checked = True
         Else
             FuseMap.FExtBit4.Checked = False
         End If
-        OnChange = ((FX And (2 ^ 5)) = 0)
-        If OnChange Then
+        Programmed = ((FX And (2 ^ 5)) = 0)
+        If Programmed Then
             FuseMap.FExtBit5.Checked = True
         Else
             FuseMap.FExtBit5.Checked = False
         End If
-        OnChange = ((FX And (2 ^ 6)) = 0)
-        If OnChange Then
+        Programmed = ((FX And (2 ^ 6)) = 0)
+        If Programmed Then
             FuseMap.FExtBit6.Checked = True
         Else
             FuseMap.FExtBit6.Checked = False
         End If
-        OnChange = ((FX And (2 ^ 7)) = 0)
-        If OnChange Then
+        Programmed = ((FX And (2 ^ 7)) = 0)
+        If Programmed Then
             FuseMap.FExtBit7.Checked = True
         Else
             FuseMap.FExtBit7.Checked = False

@@ -506,7 +506,7 @@ Public Class FT232R
     ''' the first-read configuration, and returns False after an abort.
     ''' </summary>
     Public Function Aktivate_Template(ByVal Template As Tpl) As Boolean
-        Dim EEP As FTDI.FT_DEVICE
+        Dim DeviceType As FTDI.FT_DEVICE
         Dim New_EEPROM_Data As New FTDI.FT232R_EEPROM_STRUCTURE
         Aktivate_Template = True
 
@@ -521,9 +521,9 @@ Public Class FT232R
         End If
 
         ' Type prüfen
-        FT_Device.GetDeviceType(EEP)
+        FT_Device.GetDeviceType(DeviceType)
 
-        If EEP <> FTDI.FT_DEVICE.FT_DEVICE_232R Then
+        If DeviceType <> FTDI.FT_DEVICE.FT_DEVICE_232R Then
             FT_Device.Close()
             Me.Close()
             MsgBox("!!!! Panischer Abbruch !!!!" & vbNewLine & "Das Device ist kein FT232R !")
@@ -604,25 +604,24 @@ Public Class FT232R
             If Template.Reset = Pins(i).Name Then AT_Reset_Leaf = AT_PowerOn + 2 ^ i
         Next
 
-        ' VB names are case-insensitive, so Reprog is the ReProg field.
         If New_EEPROM_Data.Cbus0 <> OrginalFTEEPROM.Cbus0 Then
-            Reprog = True
+            ReProg = True
         End If
 
         If New_EEPROM_Data.Cbus1 <> OrginalFTEEPROM.Cbus1 Then
-            Reprog = True
+            ReProg = True
         End If
 
         If New_EEPROM_Data.Cbus2 <> OrginalFTEEPROM.Cbus2 Then
-            Reprog = True
+            ReProg = True
         End If
 
         If New_EEPROM_Data.Cbus3 <> OrginalFTEEPROM.Cbus3 Then
-            Reprog = True
+            ReProg = True
         End If
 
         If New_EEPROM_Data.Cbus4 <> OrginalFTEEPROM.Cbus4 Then
-            Reprog = True
+            ReProg = True
         End If
 
         AVR_FTDI.MOSI_z.Text = Template.MOSI
@@ -638,7 +637,7 @@ Public Class FT232R
         ' description. A non-empty value also tells FT232R_FormClosing that activation succeeded.
         FT_Description = Template.FT232RBeschreibung ' als Ausnahme existiert FT_Deskription nicht mehr ein der AVR_FTDI
 
-        If Reprog = True Then
+        If ReProg = True Then
             ' FT232R Konfig übrsteuern
             If Not FT_Device.WriteFT232REEPROM(New_EEPROM_Data) = FTDI.FT_STATUS.FT_OK Then
                 Me.Close()
