@@ -44,7 +44,7 @@ Public Class Form1
         ' Parses N from "Dev N: ...". For example, "Dev 3: x" gives Mid(text, 4, 2) = "3 " and Val
         ' gives 3. N is the index in the full device list, not the position in the combo box,
         ' because only FT232R entries are listed.
-        iD = CUInt(Val(Mid(CB_Devices.Text, 4, InStr(CB_Devices.Text, ":") - 4)))
+        iD = Val(Mid(CB_Devices.Text, 4, InStr(CB_Devices.Text, ":") - 4))
         DMX_FTDI_Serial = FTDeviceList(iD).SerialNumber
 
     End Sub
@@ -200,9 +200,9 @@ Public Class Form1
     End Sub
 
     Private Sub OutKanal1_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal1.Scroll
-        ' Channel n is stored at OutBuffer(n). The slider maximum is 255, so CByte cannot
-        ' overflow.
-        OutBuffer(1) = CByte(OutKanal1.Value)
+        ' Channel n is stored at OutBuffer(n). The slider maximum is 255, so the value always fits
+        ' in a byte.
+        OutBuffer(1) = OutKanal1.Value
         DMX_Send.Set()
         ' MainRed shows the average of the four red sliders 1, 8, 15 and 22. For example, 100 +
         ' 101 + 0 + 0 = 201, and 201 / 4 = 50.25, which is stored as 50. The highest possible
@@ -211,140 +211,140 @@ Public Class Form1
     End Sub
 
     Private Sub OutKanal2_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal2.Scroll
-        OutBuffer(2) = CByte(OutKanal2.Value)
+        OutBuffer(2) = OutKanal2.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal3_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal3.Scroll
-        OutBuffer(3) = CByte(OutKanal3.Value)
+        OutBuffer(3) = OutKanal3.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal4_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal4.Scroll
-        OutBuffer(4) = CByte(OutKanal4.Value)
+        OutBuffer(4) = OutKanal4.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal5_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal5.Scroll
-        OutBuffer(5) = CByte(OutKanal5.Value)
+        OutBuffer(5) = OutKanal5.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal6_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal6.Scroll
-        OutBuffer(6) = CByte(OutKanal6.Value)
+        OutBuffer(6) = OutKanal6.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal7_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal7.Scroll
-        OutBuffer(7) = CByte(OutKanal7.Value)
+        OutBuffer(7) = OutKanal7.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal8_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal8.Scroll
-        OutBuffer(8) = CByte(OutKanal8.Value)
+        OutBuffer(8) = OutKanal8.Value
         DMX_Send.Set()
         MainRed.Value = ((OutKanal1.Value + OutKanal8.Value + OutKanal15.Value + OutKanal22.Value) / 4)
     End Sub
 
     Private Sub OutKanal9_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal9.Scroll
-        OutBuffer(9) = CByte(OutKanal9.Value)
+        OutBuffer(9) = OutKanal9.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal10_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal10.Scroll
-        OutBuffer(10) = CByte(OutKanal10.Value)
+        OutBuffer(10) = OutKanal10.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal11_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal11.Scroll
-        OutBuffer(11) = CByte(OutKanal11.Value)
+        OutBuffer(11) = OutKanal11.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal12_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal12.Scroll
-        OutBuffer(12) = CByte(OutKanal12.Value)
+        OutBuffer(12) = OutKanal12.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal13_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal13.Scroll
-        OutBuffer(13) = CByte(OutKanal13.Value)
+        OutBuffer(13) = OutKanal13.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal14_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal14.Scroll
-        OutBuffer(14) = CByte(OutKanal14.Value)
+        OutBuffer(14) = OutKanal14.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal15_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal15.Scroll
-        OutBuffer(15) = CByte(OutKanal15.Value)
+        OutBuffer(15) = OutKanal15.Value
         DMX_Send.Set()
         MainRed.Value = ((OutKanal1.Value + OutKanal8.Value + OutKanal15.Value + OutKanal22.Value) / 4)
     End Sub
 
     Private Sub OutKanal16_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal16.Scroll
-        OutBuffer(16) = CByte(OutKanal16.Value)
+        OutBuffer(16) = OutKanal16.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal17_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal17.Scroll
-        OutBuffer(17) = CByte(OutKanal17.Value)
+        OutBuffer(17) = OutKanal17.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal18_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal18.Scroll
-        OutBuffer(18) = CByte(OutKanal18.Value)
+        OutBuffer(18) = OutKanal18.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal19_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal19.Scroll
-        OutBuffer(19) = CByte(OutKanal19.Value)
+        OutBuffer(19) = OutKanal19.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal20_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal20.Scroll
-        OutBuffer(20) = CByte(OutKanal20.Value)
+        OutBuffer(20) = OutKanal20.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal21_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal21.Scroll
-        OutBuffer(21) = CByte(OutKanal21.Value)
+        OutBuffer(21) = OutKanal21.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal22_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal22.Scroll
-        OutBuffer(22) = CByte(OutKanal22.Value)
+        OutBuffer(22) = OutKanal22.Value
         DMX_Send.Set()
         MainRed.Value = ((OutKanal1.Value + OutKanal8.Value + OutKanal15.Value + OutKanal22.Value) / 4)
     End Sub
 
     Private Sub OutKanal23_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal23.Scroll
-        OutBuffer(23) = CByte(OutKanal23.Value)
+        OutBuffer(23) = OutKanal23.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal24_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal24.Scroll
-        OutBuffer(24) = CByte(OutKanal24.Value)
+        OutBuffer(24) = OutKanal24.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal25_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal25.Scroll
-        OutBuffer(25) = CByte(OutKanal25.Value)
+        OutBuffer(25) = OutKanal25.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal26_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal26.Scroll
-        OutBuffer(26) = CByte(OutKanal26.Value)
+        OutBuffer(26) = OutKanal26.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal27_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal27.Scroll
-        OutBuffer(27) = CByte(OutKanal27.Value)
+        OutBuffer(27) = OutKanal27.Value
         DMX_Send.Set()
     End Sub
 
     Private Sub OutKanal28_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutKanal28.Scroll
-        OutBuffer(28) = CByte(OutKanal28.Value)
+        OutBuffer(28) = OutKanal28.Value
         DMX_Send.Set()
     End Sub
 

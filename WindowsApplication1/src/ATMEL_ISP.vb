@@ -178,7 +178,7 @@ Module ATMEL_ISP
     Public FT_Device As New FTDI
     Public FT_Description As String = ""
     Public FT_BaudRate As Integer = FT_SecBaudRate
-    Public FT_IOMask As Byte = "0"
+    Public FT_IOMask As Byte = 0
     Public FT_InBuffer() As Byte
     ''' <summary>
     ''' 64001 bytes. Write batches stay within 63347 and read batches within 32768, so the closing
@@ -314,7 +314,7 @@ Module ATMEL_ISP
         Dim OutBufferPointer, InBufferPointer As UInt16
         FT_Device.SetBaudRate(FT_BaudRate)
         AVR_FTDI.Fortschritt.Value = 0
-        AVR_FTDI.Fortschritt.Maximum = (CInt(AVR.FLASH) >> 8)
+        AVR_FTDI.Fortschritt.Maximum = AVR.FLASH >> 8
         AVR_FTDI.InfoBox.AppendText(vbNewLine & "*** Lese Flash ***" & vbNewLine)
         AVR_FTDI.InfoBox.Refresh()
         AVR_FTDI.InfoBox.ScrollToCaret()
@@ -1009,7 +1009,7 @@ Module ATMEL_ISP
             Do
                 ' Reads UFFa_0, UFFa_1 and so on for boxes 1 to 6, stopping at the first missing
                 ' number. A gap ends that box's list, and a box with no entries stays hidden.
-                TempString = AT_Get_Name("UFF" & CStr(Val(a)) & "_" & CStr(Val(b)))
+                TempString = AT_Get_Name("UFF" & a & "_" & b)
                 'Zu Festellung ob der Eintrag von einem der Benannt ist oder einem Mögliche dadurch beendet wird
                 If TempString = "" Then Exit Do
                 Eintrag = AT_Get_UFF_Entry(TempString)

@@ -306,7 +306,7 @@ Public Class AVR_FTDI
             FT_Device.InTransferSize(FT_USBBuffer)
             ' Here the first contact with the target runs at 1984 baud, while the .fuses path
             ' above uses FT_SecBaudRate.
-            FT_Device.SetBaudRate(1984UI)
+            FT_Device.SetBaudRate(1984)
             InfoBox.AppendText("Connect OK !" + ControlChars.CrLf)
             Refresh()
 

@@ -415,7 +415,7 @@ Public Class FT232R
         TplEntry.CLK12 = CB_CLK_12.Text
 
         ' Reconfig noch aufsammeln
-        If CB_Reconfig.Checked = "True" Then
+        If CB_Reconfig.Checked Then
             TplEntry.Reconfig = True
         Else
             TplEntry.Reconfig = False

@@ -47,7 +47,7 @@ Public Class FT232Select
 
         ' The index is read back out of the "Dev N: " prefix. For "Dev 3: X" the colon is at 6, so
         ' Mid takes " 3" and Val gives 3.
-        SelectDev = CInt(Val(Mid(CB_Devices.Text, 4, InStr(CB_Devices.Text, ":") - 4)))
+        SelectDev = Val(Mid(CB_Devices.Text, 4, InStr(CB_Devices.Text, ":") - 4))
         TempDes = ftdiDeviceList(SelectDev).Description
         TempSer = ftdiDeviceList(SelectDev).SerialNumber
         FT_Description_Dev.Text = ftdiDeviceList(SelectDev).Description
@@ -95,7 +95,7 @@ Public Class FT232Select
         FT232R.TplEntry.FT232RSeriennummer = FT_Serial_Dev.Text
         ' The EEPROM is rewritten only if the fields were edited away from the device's own
         ' values.
-        If (TempDes <> FT_Description_Dev.Text = True) Or (TempSer <> FT_Serial_Dev.Text = True) Then SetDevName()
+        If TempDes <> FT_Description_Dev.Text Or TempSer <> FT_Serial_Dev.Text Then SetDevName()
         Texit = False
         Me.Close()
     End Sub
