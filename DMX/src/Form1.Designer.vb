@@ -47,7 +47,7 @@ Partial Class Form1
         Me.OutKanal13 = New System.Windows.Forms.TrackBar()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button2 = New System.Windows.Forms.Button()
-        Me.UTP_Loop = New System.ComponentModel.BackgroundWorker()
+        Me.UDP_Loop = New System.ComponentModel.BackgroundWorker()
         Me.OutKanal28 = New System.Windows.Forms.TrackBar()
         Me.OutKanal27 = New System.Windows.Forms.TrackBar()
         Me.OutKanal26 = New System.Windows.Forms.TrackBar()
@@ -323,7 +323,7 @@ Partial Class Form1
         Me.Button2.Text = "Button2"
         Me.Button2.UseVisualStyleBackColor = True
         '
-        'UTP_Loop
+        'UDP_Loop
         '
         '
         'OutKanal28
@@ -567,7 +567,7 @@ Partial Class Form1
     Friend WithEvents OutKanal13 As System.Windows.Forms.TrackBar
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
-    Friend WithEvents UTP_Loop As System.ComponentModel.BackgroundWorker
+    Friend WithEvents UDP_Loop As System.ComponentModel.BackgroundWorker
     Friend WithEvents OutKanal28 As System.Windows.Forms.TrackBar
     Friend WithEvents OutKanal27 As System.Windows.Forms.TrackBar
     Friend WithEvents OutKanal26 As System.Windows.Forms.TrackBar

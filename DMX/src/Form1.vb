@@ -69,7 +69,7 @@ Public Class Form1
         ' Both workers are waiting before the RTS pulse below, so data arriving after the reset
         ' wakes the reader loop.
         DMX_EVENTS.RunWorkerAsync()
-        UTP_Loop.RunWorkerAsync()
+        UDP_Loop.RunWorkerAsync()
 
 
         myFTDI_RC = DMX_FTDI.SetRTS(True)      ' Reset FTDI
@@ -178,7 +178,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub UTP_Loop_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles UTP_Loop.DoWork
+    Private Sub UTP_Loop_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles UDP_Loop.DoWork
         ' UDP Open
         Dim groupEP As New IPEndPoint(IPAddress.Any, 0)
         Dim rcvBuffer As Byte()
@@ -359,7 +359,7 @@ Public Class Form1
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        ' Sends from local port 11000 to port 11001 on the same machine, where UTP_Loop listens.
+        ' Sends from local port 11000 to port 11001 on the same machine, where UDP_Loop listens.
         Dim udpSender As New UdpClient(11000)
         Try
             udpSender.Connect("127.0.0.1", 11001)
