@@ -178,7 +178,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub UTP_Loop_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles UDP_Loop.DoWork
+    Private Sub UDP_Loop_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles UDP_Loop.DoWork
         ' UDP Open
         Dim groupEP As New IPEndPoint(IPAddress.Any, 0)
         Dim rcvBuffer As Byte()
